@@ -161,12 +161,12 @@ Partial Public Class FrmSearchDefinition
                 QueryString = Replace(QueryString, "<<SETTINGDATEVALUE1>>", _
                         "N'" & _
                         Year(Me.pickFromDate1.Value).ToString & "-" & _
-                        Right("00" & Month(Me.pickFromDate1.Value).ToString, 2) & "-" & _
-                        Right("00" & DatePart(DateInterval.Day, _
+                        Microsoft.VisualBasic.Right("00" & Month(Me.pickFromDate1.Value).ToString, 2) & "-" & _
+                        Microsoft.VisualBasic.Right("00" & DatePart(DateInterval.Day, _
                         Me.pickFromDate1.Value).ToString, 2).ToString _
                         & "T" & _
-                        Right("00" & DatePart(DateInterval.Hour, Me.pickFromDate1.Value), 2) & _
-                        ":" & Right("00" & DatePart(DateInterval.Minute, Me.pickFromDate1.Value), 2) & _
+                        Microsoft.VisualBasic.Right("00" & DatePart(DateInterval.Hour, Me.pickFromDate1.Value), 2) & _
+                        ":" & Microsoft.VisualBasic.Right("00" & DatePart(DateInterval.Minute, Me.pickFromDate1.Value), 2) & _
                         ":00'")
 
                 ' The end of the range uses the same format, so both limits are stored to the
@@ -174,12 +174,12 @@ Partial Public Class FrmSearchDefinition
                 QueryString = Replace(QueryString, "<<SETTINGDATEVALUE2>>", _
                         "N'" & _
                         Year(Me.pickToDate1.Value).ToString & "-" & _
-                        Right("00" & Month(Me.pickToDate1.Value).ToString, 2) & "-" & _
-                        Right("00" & DatePart(DateInterval.Day, _
+                        Microsoft.VisualBasic.Right("00" & Month(Me.pickToDate1.Value).ToString, 2) & "-" & _
+                        Microsoft.VisualBasic.Right("00" & DatePart(DateInterval.Day, _
                         Me.pickToDate1.Value).ToString, 2).ToString _
                         & "T" & _
-                        Right("00" & DatePart(DateInterval.Hour, Me.pickToDate1.Value), 2) & _
-                        ":" & Right("00" & DatePart(DateInterval.Minute, Me.pickToDate1.Value), 2) & _
+                        Microsoft.VisualBasic.Right("00" & DatePart(DateInterval.Hour, Me.pickToDate1.Value), 2) & _
+                        ":" & Microsoft.VisualBasic.Right("00" & DatePart(DateInterval.Minute, Me.pickToDate1.Value), 2) & _
                         ":00'")
 
                 DataReader = gExecuteQueryAndReturnDataReader(0, QueryString, gconnRepository, False, 60)
@@ -208,23 +208,23 @@ Partial Public Class FrmSearchDefinition
                     QueryString = Replace(QueryString, "<<SETTINGDATEVALUE1>>", _
                             "N'" & _
                             Year(Me.pickFromDate2.Value).ToString & "-" & _
-                            Right("00" & Month(Me.pickFromDate2.Value).ToString, 2) & "-" & _
-                            Right("00" & DatePart(DateInterval.Day, _
+                            Microsoft.VisualBasic.Right("00" & Month(Me.pickFromDate2.Value).ToString, 2) & "-" & _
+                            Microsoft.VisualBasic.Right("00" & DatePart(DateInterval.Day, _
                             Me.pickFromDate2.Value).ToString, 2).ToString _
                             & "T" & _
-                            Right("00" & DatePart(DateInterval.Hour, Me.pickFromDate2.Value), 2) & _
-                            ":" & Right("00" & DatePart(DateInterval.Minute, Me.pickFromDate2.Value), 2) & _
+                            Microsoft.VisualBasic.Right("00" & DatePart(DateInterval.Hour, Me.pickFromDate2.Value), 2) & _
+                            ":" & Microsoft.VisualBasic.Right("00" & DatePart(DateInterval.Minute, Me.pickFromDate2.Value), 2) & _
                             ":00'")
 
                     QueryString = Replace(QueryString, "<<SETTINGDATEVALUE2>>", _
                             "N'" & _
                             Year(Me.pickToDate2.Value).ToString & "-" & _
-                            Right("00" & Month(Me.pickToDate2.Value).ToString, 2) & "-" & _
-                            Right("00" & DatePart(DateInterval.Day, _
+                            Microsoft.VisualBasic.Right("00" & Month(Me.pickToDate2.Value).ToString, 2) & "-" & _
+                            Microsoft.VisualBasic.Right("00" & DatePart(DateInterval.Day, _
                             Me.pickToDate2.Value).ToString, 2).ToString _
                             & "T" & _
-                            Right("00" & DatePart(DateInterval.Hour, Me.pickToDate2.Value), 2) & _
-                            ":" & Right("00" & DatePart(DateInterval.Minute, Me.pickToDate2.Value), 2) & _
+                            Microsoft.VisualBasic.Right("00" & DatePart(DateInterval.Hour, Me.pickToDate2.Value), 2) & _
+                            ":" & Microsoft.VisualBasic.Right("00" & DatePart(DateInterval.Minute, Me.pickToDate2.Value), 2) & _
                             ":00'")
 
                     DataReader = gExecuteQueryAndReturnDataReader(0, QueryString, gconnRepository, False, 60)

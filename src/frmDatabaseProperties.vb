@@ -73,14 +73,14 @@ Public Class frmDatabaseProperties
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         Try
             ' Shows whole seconds elapsed since lngStartTime.
-            lblQueryTime.Text = "Timer: " & CStr(CLng(Timer) - lngStartTime) & " seconds. "
+            lblQueryTime.Text = "Timer: " & CStr(CLng(DateAndTime.Timer) - lngStartTime) & " seconds. "
             Dim intListPosition As Integer
             Dim intWaitResult As Integer
 
             If boolReadyToRunAsyncQuery0 = True Then
                 ProgressBar1.Value = ProgressBar1.Maximum
                 ProgressBar1.Visible = True
-                lngStartTime = Timer
+                lngStartTime = DateAndTime.Timer
                 lblStatus.Text = "Status: Querying the database..."
                 ' Fills the placeholders in the query resource. NULL for the database name is
                 ' passed straight into the SQL text.
@@ -124,13 +124,13 @@ Public Class frmDatabaseProperties
                         btnStop.Enabled = False
                         btnRefresh.Enabled = True
 
-                        lblQueryTime.Text = "Timer: " & CStr(CLng(Timer) - lngStartTime) & " seconds. "
+                        lblQueryTime.Text = "Timer: " & CStr(CLng(DateAndTime.Timer) - lngStartTime) & " seconds. "
 
                         DataReader0 = cmdAsync0.EndExecuteReader(AsyncResult0)
 
                         btnStop.Enabled = True
                         btnRefresh.Enabled = False
-                        lblQueryTime.Text = "Timer: " & CStr(CLng(Timer) - lngStartTime) & " seconds. "
+                        lblQueryTime.Text = "Timer: " & CStr(CLng(DateAndTime.Timer) - lngStartTime) & " seconds. "
 
                         ' Stops further ticks once results are in. Clearing the check flag below
                         ' lets the finishing block at 321 complete the run in this same tick.
@@ -171,7 +171,7 @@ Public Class frmDatabaseProperties
                 Timer1.Enabled = False
                 ProgressBar1.Visible = False
                 lblStatus.Text = "Status: Completed at " & CStr(TimeOfDay)
-                lblQueryTime.Text = "Timer: " & CStr(CLng(Timer) - lngStartTime) & " seconds. "
+                lblQueryTime.Text = "Timer: " & CStr(CLng(DateAndTime.Timer) - lngStartTime) & " seconds. "
 
                 btnStop.Enabled = False
                 btnRefresh.Enabled = True
@@ -321,7 +321,7 @@ Public Class frmDatabaseProperties
         ' Only arms the state machine; the query itself starts on the next timer tick.
         boolReadyToRunAsyncQuery0 = True
         boolCheckForAsyncResults0 = False
-        lngStartTime = Timer
+        lngStartTime = DateAndTime.Timer
         Timer1.Enabled = True
 
     End Sub

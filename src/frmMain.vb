@@ -7,12 +7,12 @@ Public Class frmMain
 
     ''' <summary>
     ''' The settings are saved before the connections close. Application.Exit also ends the program
-    ''' while other windows are still open.
+    ''' while other windows are still open; it is not called again when it is what closes the form.
     ''' </summary>
     Private Sub frmMain_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         gWriteSettingsToRegistry()
         gCloseAllConnections()
-        Application.Exit()
+        If e.CloseReason <> CloseReason.ApplicationExitCall Then Application.Exit()
     End Sub
 
 

@@ -56,7 +56,7 @@ Public Class frmScripted
             btnStop.Enabled = False
             ToolStripStatus.Visible = False
             ToolStripProgressBar.Visible = False
-            lblQueryTimer.Text = "Timer: " & CStr(CLng(Timer) - lngStartTime) & " seconds. "
+            lblQueryTimer.Text = "Timer: " & CStr(CLng(DateAndTime.Timer) - lngStartTime) & " seconds. "
             lblStatus.Text = "Status: Search Cancelled."
 
             ' Close out query 0.
@@ -139,7 +139,7 @@ Public Class frmScripted
             ToolStripProgressBar.Visible = True
 
             ' save time for the timer on the window.
-            lngStartTime = Timer
+            lngStartTime = DateAndTime.Timer
 
             If gboolPreviousWindowMaximized = True Then
                 Me.WindowState = FormWindowState.Maximized
@@ -163,7 +163,7 @@ Public Class frmScripted
 
             ' the status bar.
             ToolStripProgressBar.Visible = False
-            lblQueryTimer.Text = "Timer: " & CStr(CLng(Timer) - lngStartTime) & " seconds. "
+            lblQueryTimer.Text = "Timer: " & CStr(CLng(DateAndTime.Timer) - lngStartTime) & " seconds. "
             lblQueryTimer.Visible = True
 
             ' Sets the starting flag state so the first tick of whichever timer is started
@@ -195,7 +195,7 @@ Public Class frmScripted
 
         Try
 
-            lblQueryTimer.Text = "Timer: " & CStr(CLng(Timer) - lngStartTime) & " seconds. "
+            lblQueryTimer.Text = "Timer: " & CStr(CLng(DateAndTime.Timer) - lngStartTime) & " seconds. "
 
             ' if we are ready to initiate query 0, set it up for aysnc execution and start it.
             If boolReadyToRunAsyncQuery0 = True Then
@@ -267,7 +267,7 @@ Public Class frmScripted
                 boolCheckForAsyncResults0 = False
                 btnStop.Enabled = False
                 ToolStripProgressBar.Visible = False
-                lblQueryTimer.Text = "Timer: " & CStr(CLng(Timer) - lngStartTime) & " seconds. "
+                lblQueryTimer.Text = "Timer: " & CStr(CLng(DateAndTime.Timer) - lngStartTime) & " seconds. "
                 ' Only UPDATE needs the PK CASE lists from Timer2. SELECT and DELETE go straight
                 ' to Timer2b.
                 If gstrScriptForm = "UPDATE" Then   ' If we are trying this form, start this timer.
@@ -293,7 +293,7 @@ Public Class frmScripted
 
         Try
 
-            lblQueryTimer.Text = "Timer: " & CStr(CLng(Timer) - lngStartTime) & " seconds. "
+            lblQueryTimer.Text = "Timer: " & CStr(CLng(DateAndTime.Timer) - lngStartTime) & " seconds. "
 
             ' if we are ready to initiate query 0, set it up for aysnc execution and start it.
             If boolReadyToRunAsyncQuery0 = True Then
@@ -358,7 +358,7 @@ Public Class frmScripted
                 boolCheckForAsyncResults0 = False
                 btnStop.Enabled = False
                 ToolStripProgressBar.Visible = False
-                lblQueryTimer.Text = "Timer: " & CStr(CLng(Timer) - lngStartTime) & " seconds. "
+                lblQueryTimer.Text = "Timer: " & CStr(CLng(DateAndTime.Timer) - lngStartTime) & " seconds. "
                 Timer2b.Enabled = True
             End If
         Catch ex As Exception
@@ -377,7 +377,7 @@ Public Class frmScripted
 
         Try
 
-            lblQueryTimer.Text = "Timer: " & CStr(CLng(Timer) - lngStartTime) & " seconds. "
+            lblQueryTimer.Text = "Timer: " & CStr(CLng(DateAndTime.Timer) - lngStartTime) & " seconds. "
 
             ' if we are ready to initiate query 0, set it up for aysnc execution and start it.
             If boolReadyToRunAsyncQuery0 = True Then
@@ -452,7 +452,7 @@ Public Class frmScripted
                 boolCheckForAsyncResults0 = False
                 btnStop.Enabled = False
                 ToolStripProgressBar.Visible = False
-                lblQueryTimer.Text = "Timer: " & CStr(CLng(Timer) - lngStartTime) & " seconds. "
+                lblQueryTimer.Text = "Timer: " & CStr(CLng(DateAndTime.Timer) - lngStartTime) & " seconds. "
                 ' Clears old text so Timer3 starts from an empty box. With no rows returned, the
                 ' box stays empty.
                 RichTextBox1.Clear()
@@ -478,7 +478,7 @@ Public Class frmScripted
 
         Try
 
-            lblQueryTimer.Text = "Timer: " & CStr(CLng(Timer) - lngStartTime) & " seconds. "
+            lblQueryTimer.Text = "Timer: " & CStr(CLng(DateAndTime.Timer) - lngStartTime) & " seconds. "
 
             ' if we are ready to initiate query 0, set it up for aysnc execution and start it.
             If boolReadyToRunAsyncQuery0 = True Then
@@ -561,7 +561,7 @@ Public Class frmScripted
                                     ' The year is padded or cut to 4 digits and the month, day,
                                     ' hour and minute to 2 digits, with seconds always ":00". For
                                     ' example, month 3 becomes "03" and hour 9 becomes "09".
-                                    tmpReplaceValue = CStr(Right("00" & Year(frmSetReplaceWith.pickReplaceDate.Value).ToString(), 4)) & "-" & CStr(Right("00" & Month(frmSetReplaceWith.pickReplaceDate.Value).ToString(), 2)) & "-" & CStr(Right("00" & DatePart(DateInterval.Day, frmSetReplaceWith.pickReplaceDate.Value).ToString(), 2)).ToString() & "T" & CStr(Right("00" & DatePart(DateInterval.Hour, frmSetReplaceWith.pickReplaceDate.Value), 2)) & ":" & CStr(Right("00" & DatePart(DateInterval.Minute, frmSetReplaceWith.pickReplaceDate.Value), 2)) & ":00"
+                                    tmpReplaceValue = CStr(Microsoft.VisualBasic.Right("00" & Year(frmSetReplaceWith.pickReplaceDate.Value).ToString(), 4)) & "-" & CStr(Microsoft.VisualBasic.Right("00" & Month(frmSetReplaceWith.pickReplaceDate.Value).ToString(), 2)) & "-" & CStr(Microsoft.VisualBasic.Right("00" & DatePart(DateInterval.Day, frmSetReplaceWith.pickReplaceDate.Value).ToString(), 2)).ToString() & "T" & CStr(Microsoft.VisualBasic.Right("00" & DatePart(DateInterval.Hour, frmSetReplaceWith.pickReplaceDate.Value), 2)) & ":" & CStr(Microsoft.VisualBasic.Right("00" & DatePart(DateInterval.Minute, frmSetReplaceWith.pickReplaceDate.Value), 2)) & ":00"
                                 ElseIf frmSetReplaceWith.NumReplaceNumber.Visible = True Then
                                     tmpReplaceValue = CStr(frmSetReplaceWith.NumReplaceNumber.Value)
                                 ElseIf frmSetReplaceWith.txtReplaceText.Visible = True Then
@@ -622,7 +622,7 @@ Public Class frmScripted
                     btnCopyToClipboard.Enabled = True
                 End If
                 btnLoad.Enabled = True
-                lblQueryTimer.Text = "Timer: " & CStr(CInt(Timer) - lngStartTime) & " seconds. "
+                lblQueryTimer.Text = "Timer: " & CStr(CInt(DateAndTime.Timer) - lngStartTime) & " seconds. "
                 ToolStripProgressBar.Visible = False
                 ToolStripStatus.Text = "Status: Done."
                 btnStop.Enabled = False

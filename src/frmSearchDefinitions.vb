@@ -3,7 +3,7 @@ Option Explicit On
 Partial Public Class FrmSearchDefinition
     Inherits System.Windows.Forms.Form
 
-    Dim boolNewSearch As Boolean = False
+    Friend boolNewSearch As Boolean = False
     Dim boolShowSuggestionsButton As Boolean = False
     Dim boolPressedKeyDownInTextBox As Boolean = False
 

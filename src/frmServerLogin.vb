@@ -169,25 +169,19 @@ Public Class frmServerLogin
             gconnBuilder.UserID = gstrSQLUsername
             gconnBuilder.Password = gstrPassword
             gconnBuilder.Item("Initial Catalog") = gstrMasterDatabase
-            gconnBuilder.Item("Asynchronous Processing") = "False"
             gconnBuilder.Item("Connect Timeout") = gstrConnectionTimeout
-            gconnBuilder.Item("Asynchronous Processing") = "False"
-            ' The builder is shared, so each string is captured right after setting the flag. For
-            ' example, Server=S1 with timeout 15 gives a master string ending in "Asynchronous
-            ' Processing=False", then the same keys with "True".
+            ' The async strings equal the plain ones: .NET 4.5 and later need no "Asynchronous
+            ' Processing" for Begin/End commands.
             gstrMasterConnectionString = gconnBuilder.ConnectionString
-            gconnBuilder.Item("Asynchronous Processing") = "True"
             gstrMasterAsyncConnectionString = gconnBuilder.ConnectionString
 
             ' With no repository name, the repository strings keep their earlier values, and the
-            ' builder is left with master and asynchronous processing on.
+            ' builder is left with master.
             If gstrRepositoryDatabaseName = "" Or gstrRepositoryDatabaseName = Nothing Then Exit Sub
 
             'save repository connection string
-            gconnBuilder.Item("Asynchronous Processing") = "False"
             gconnBuilder.Item("Initial Catalog") = gstrRepositoryDatabaseName
             gstrRepositoryConnectionString = gconnBuilder.ConnectionString
-            gconnBuilder.Item("Asynchronous Processing") = "True"
             gstrRepositoryAsyncConnectionString = gconnBuilder.ConnectionString
 
         Catch ex As Exception
