@@ -783,7 +783,7 @@ Public Class Session
             If t.Id <> 0 Then Throw Err(2714, $"There is already an object named '{t.Name}' in the database.")
             If qr.Cols.Any(Function(c) c.N = "") Then Throw Err(1038, "An object or column name is missing or empty. For SELECT INTO statements, verify each column has a name.")
             Exec($"CREATE TABLE {t.Alias}.{Q(t.SName)} ({String.Join(", ", qr.Cols.Select(Function(c) Q(c.N) & " " & SqliteDecl(If(c.T, Typ("int"))) & If(IsStr(c.T), " COLLATE CI", "")))})")
-            Dim id = NewId(t)
+            Dim id = NewId(t) : t.Id = id
             Meta($"INSERT INTO {t.Alias}.__objects (object_id, name, schema_id, schema_name, type, type_desc, parent_object_id, sqlite_name, create_date, modify_date) VALUES (@a0, @a1, 1, @a2, 'U', 'USER_TABLE', 0, @a3, @a4, @a4)",
                  id, t.Name, t.Schema, t.SName, DateTime.Now.ToString(DateFmt))
             If t.Db = "temp" AndAlso Cur.Parent IsNot Nothing Then Cur.Temps.Add(t)

@@ -1,6 +1,5 @@
 ' SQL Server stand-in: the TDS tokens sent to the client (LOGINACK, ENVCHANGE, INFO, ERROR, COLMETADATA, ROW, DONE...)
 ' and the RPC parameters read from it. Strings go out under SQL_Latin1_General_CP1_CI_AS.
-Imports System.Data.SqlTypes
 
 Class TdsWriter
     Inherits IO.BinaryWriter
@@ -191,7 +190,7 @@ Class TdsWriter
                 Return BitConverter.GetBytes(days).Concat(BitConverter.GetBytes(CUInt(ticks))).ToArray()
             Case SqlType.UniqueIdentifier : Return If(TypeOf v Is Guid, CType(v, Guid), Guid.Parse(v)).ToByteArray()
             Case Else ' decimal: sign, then 16 bytes of the value scaled to an integer
-                Dim sd = SqlDecimal.ConvertToPrecScale(New SqlDecimal(CDec(v)), c.Precision, c.Scale)
+                Dim sd = Data.SqlTypes.SqlDecimal.ConvertToPrecScale(New Data.SqlTypes.SqlDecimal(CDec(v)), c.Precision, c.Scale)
                 Return {CByte(If(sd.IsPositive, 1, 0))}.Concat(sd.Data.SelectMany(Function(x) BitConverter.GetBytes(x))).ToArray()
         End Select
     End Function
@@ -232,7 +231,7 @@ Class TdsWriter
                 n = r.ReadByte() : p.Type = SqlType.Decimal
                 If n = 0 Then Return p
                 Dim positive = r.ReadByte() = 1, data = r.ReadBytes(n - 1).Concat(New Byte(15) {}).ToArray()
-                p.Value = New SqlDecimal(precision, scale, positive, BitConverter.ToInt32(data, 0), BitConverter.ToInt32(data, 4),
+                p.Value = New Data.SqlTypes.SqlDecimal(precision, scale, positive, BitConverter.ToInt32(data, 0), BitConverter.ToInt32(data, 4),
                                          BitConverter.ToInt32(data, 8), BitConverter.ToInt32(data, 12)).Value
             Case &H28, &H2A ' date, datetime2
                 Dim scale = If(type = &H2A, r.ReadByte(), 0)
