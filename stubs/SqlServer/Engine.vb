@@ -568,8 +568,8 @@ Public Class Session
             Case TypeOf st Is TryCatchStatement : Return RunTry(CType(st, TryCatchStatement))
             Case TypeOf st Is DeclareVariableStatement
                 For Each d In CType(st, DeclareVariableStatement).Declarations
-                    If Cur.Vars.ContainsKey(d.VariableName.Value) Then Throw Err(134, $"The variable name '{d.VariableName.Value}' has already been declared. Variable names must be unique within a query batch or stored procedure.")
-                    Cur.Vars(d.VariableName.Value) = New Var With {.T = DeclType(d.DataType, 1)}
+                    ' A DECLARE run again (in a loop) keeps the variable and its value, as in SQL Server.
+                    If Not Cur.Vars.ContainsKey(d.VariableName.Value) Then Cur.Vars(d.VariableName.Value) = New Var With {.T = DeclType(d.DataType, 1)}
                     If d.Value IsNot Nothing Then
                         Dim x = Eval(d.Value)
                         SetVar(d.VariableName.Value, x.V, x.T)
