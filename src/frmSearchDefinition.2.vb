@@ -44,7 +44,7 @@ Partial Public Class FrmSearchDefinition
                 .Columns(3).Name = "Schema (Owner)"
                 .Columns(4).Name = "Table Name"
                 ' The ObjectID column stays in the grid but is hidden.
-                .Columns(0).Width = 0
+                .Columns(0).Width = 5
                 .Columns(0).Visible = False
                 .Columns(2).Visible = True
                 .AutoResizeColumns(DataGridViewAutoSizeColumnsMode.AllCells)
@@ -585,7 +585,7 @@ Partial Public Class FrmSearchDefinition
                             MsgBox("Please enter a valid date", MsgBoxStyle.Information, "Invalid date time")
                             pickerScheduleDate.Focus()
                             Exit Sub
-                        ElseIf IsDate(pickerScheduleDate.Value & " " & pickerScheduleTime.Value) = False Then
+                        ElseIf IsDate(pickerScheduleDate.Text & " " & pickerScheduleTime.Text) = False Then
                             MsgBox("Please enter a valid date", MsgBoxStyle.Information, "Invalid date time")
                             pickerScheduleTime.Focus()
                             Exit Sub

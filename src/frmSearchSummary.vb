@@ -274,7 +274,7 @@ Public Class frmSearchSummary
                 .Columns(10).Visible = False
                 .Columns(11).Visible = False
                 .Columns(12).Visible = False
-                .Columns(0).Width = 0
+                .Columns(0).Width = 5
                 ' Visible widths are fractions of the grid width, each less 3 px; 0.075, 0.175,
                 ' 0.1, 0.3, 0.15 and 0.2 add to 1. Example: at 570 px, Type gets 42.75 - 3 =
                 ' 39.75, stored as 40, and Table/View gets 168.
@@ -284,12 +284,12 @@ Public Class frmSearchSummary
                 .Columns(4).Width = ((0.3 * .Width) - 3)
                 .Columns(5).Width = ((0.15 * .Width) - 3)
                 .Columns(6).Width = ((0.2 * .Width) - 3)
-                .Columns(7).Width = 0
-                .Columns(8).Width = 0
-                .Columns(9).Width = 0
-                .Columns(10).Width = 0
-                .Columns(11).Width = 0
-                .Columns(12).Width = 0
+                .Columns(7).Width = 5
+                .Columns(8).Width = 5
+                .Columns(9).Width = 5
+                .Columns(10).Width = 5
+                .Columns(11).Width = 5
+                .Columns(12).Width = 5
                 .SelectionMode = DataGridViewSelectionMode.FullRowSelect
                 .MultiSelect = True
 
@@ -327,19 +327,19 @@ Public Class frmSearchSummary
                 .Columns(10).Visible = False
                 .Columns(11).Visible = False
                 .Columns(12).Visible = False
-                .Columns(0).Width = 0
+                .Columns(0).Width = 5
                 .Columns(1).Width = ((0.075 * .Width) - 3)
                 .Columns(2).Width = ((0.175 * .Width) - 3)
                 .Columns(3).Width = ((0.1 * .Width) - 3)
                 .Columns(4).Width = ((0.3 * .Width) - 3)
                 .Columns(5).Width = ((0.15 * .Width) - 3)
                 .Columns(6).Width = ((0.2 * .Width) - 3)
-                .Columns(7).Width = 0
-                .Columns(8).Width = 0
-                .Columns(9).Width = 0
-                .Columns(10).Width = 0
-                .Columns(11).Width = 0
-                .Columns(12).Width = 0
+                .Columns(7).Width = 5
+                .Columns(8).Width = 5
+                .Columns(9).Width = 5
+                .Columns(10).Width = 5
+                .Columns(11).Width = 5
+                .Columns(12).Width = 5
                 .SelectionMode = DataGridViewSelectionMode.FullRowSelect
                 .MultiSelect = True
             End With
@@ -1132,6 +1132,7 @@ Public Class frmSearchSummary
                         ' Slot 0 is marked free. The next tick hands it the next object before
                         ' polling again.
                         boolCheckForAsyncResults0 = False
+                        waitHandles(0) = New Threading.ManualResetEvent(False)
                         boolReadyToRunAsyncQuery0 = True
                         lblStatus.Text = ""
 
@@ -1198,6 +1199,7 @@ Public Class frmSearchSummary
                             drDBObjects1.Close()
                         End If
                         boolCheckForAsyncResults1 = False
+                        waitHandles(1) = New Threading.ManualResetEvent(False)
                         boolReadyToRunAsyncQuery1 = True
                         lblStatus2.Text = ""
 
@@ -1632,6 +1634,7 @@ Public Class frmSearchSummary
                         End If
 
                         boolCheckForAsyncResults0 = False
+                        waitHandles(0) = New Threading.ManualResetEvent(False)
                         boolReadyToRunAsyncQuery0 = True
 
                     Case 1
@@ -1671,6 +1674,7 @@ Public Class frmSearchSummary
                         End If
 
                         boolCheckForAsyncResults1 = False
+                        waitHandles(1) = New Threading.ManualResetEvent(False)
                         boolReadyToRunAsyncQuery1 = True
                     Case 258
                         'cannot occur.  Always either 0 (complete) or 257 (timeout) for executenonquery 

@@ -87,7 +87,7 @@ Partial Public Class frmSelectTables
                 .Columns(6).Name = "Table Updated"
                 ' The hidden ObjectID column travels with every row moved between the grids,
                 ' because the move buttons copy all seven cells.
-                .Columns(0).Width = 0
+                .Columns(0).Width = 5
                 .Columns(0).Visible = False
                 .SelectionMode = Windows.Forms.DataGridViewSelectionMode.FullRowSelect
                 .MultiSelect = True
@@ -109,7 +109,7 @@ Partial Public Class frmSelectTables
                 .Columns(4).Name = "Table Name"
                 .Columns(5).Name = "Total Rows"
                 .Columns(6).Name = "Table Updated"
-                .Columns(0).Width = 0
+                .Columns(0).Width = 5
                 .Columns(0).Visible = False
                 .SelectionMode = Windows.Forms.DataGridViewSelectionMode.FullRowSelect
                 .MultiSelect = True

@@ -83,7 +83,7 @@ Public Class frmSelectTablesForBrowsing
                 .Sort(.Columns(3), System.ComponentModel.ListSortDirection.Ascending)
                 ' The hidden ObjectID column must stay first. Load matches on it and Next reads it
                 ' from Cells(0).
-                .Columns(0).Width = 0
+                .Columns(0).Width = 5
                 .Columns(0).Visible = False
                 .SelectionMode = DataGridViewSelectionMode.FullRowSelect
                 .MultiSelect = True
@@ -99,7 +99,7 @@ Public Class frmSelectTablesForBrowsing
                 .Columns(2).Name = "Schema (Owner)"
                 .Columns(3).Name = "Table Name"
                 .Sort(.Columns(3), System.ComponentModel.ListSortDirection.Ascending)
-                .Columns(0).Width = 0
+                .Columns(0).Width = 5
                 .Columns(0).Visible = False
                 .SelectionMode = DataGridViewSelectionMode.FullRowSelect
                 .MultiSelect = True

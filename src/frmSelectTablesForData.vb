@@ -256,14 +256,14 @@ Public Class frmSelectTablesForData
                 .Columns(12).Visible = False
 
                 ' Set column widths
-                .Columns(0).Width = 0
-                .Columns(1).Width = 0
-                .Columns(7).Width = 0
-                .Columns(8).Width = 0
-                .Columns(9).Width = 0
-                .Columns(10).Width = 0
-                .Columns(11).Width = 0
-                .Columns(12).Width = 0
+                .Columns(0).Width = 5
+                .Columns(1).Width = 5
+                .Columns(7).Width = 5
+                .Columns(8).Width = 5
+                .Columns(9).Width = 5
+                .Columns(10).Width = 5
+                .Columns(11).Width = 5
+                .Columns(12).Width = 5
 
                 ' Set column selection type
                 .SelectionMode = DataGridViewSelectionMode.FullRowSelect
@@ -303,14 +303,14 @@ Public Class frmSelectTablesForData
                 .Columns(12).Visible = False
 
                 ' Set column widths
-                .Columns(0).Width = 0
-                .Columns(1).Width = 0
-                .Columns(7).Width = 0
-                .Columns(8).Width = 0
-                .Columns(9).Width = 0
-                .Columns(10).Width = 0
-                .Columns(11).Width = 0
-                .Columns(12).Width = 0
+                .Columns(0).Width = 5
+                .Columns(1).Width = 5
+                .Columns(7).Width = 5
+                .Columns(8).Width = 5
+                .Columns(9).Width = 5
+                .Columns(10).Width = 5
+                .Columns(11).Width = 5
+                .Columns(12).Width = 5
 
                 ' Set column selection type
                 .SelectionMode = DataGridViewSelectionMode.FullRowSelect

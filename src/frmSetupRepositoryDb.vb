@@ -1,13 +1,14 @@
 Imports System.Data.SqlClient
 Imports System.Deployment.Application
 ''' <summary>
-''' Dialog for picking the repository database. The OK path keeps the form open by setting
-''' boolDonotClose, which FormClosing reads.
+''' Dialog for picking the repository database. OK closes it once its step has succeeded; a
+''' failed step leaves it open with boolDonotClose set, which FormClosing reads.
 ''' </summary>
 Public Class frmSetupRepositoryDb
     ''' <summary>
-    ''' Set when validation or creation fails. OK_Button has DialogResult.OK, so the form starts
-    ''' closing after every OK click, and this flag cancels that close once.
+    ''' Set when validation or creation fails, cleared at each OK click. OK_Button has no
+    ''' DialogResult (under Mono setting one raises FormClosing before the click handler runs), so
+    ''' a set flag only cancels the next Cancel or close once.
     ''' </summary>
     Private boolDonotClose As Boolean
     Private QueryString As String
@@ -345,6 +346,7 @@ Public Class frmSetupRepositoryDb
             Dim strChoosenDatabase As String
             Dim i As Integer
             Dim result As Integer
+            boolDonotClose = False
             Me.Cursor = Cursors.WaitCursor
 
             'I want to create a new repository database
@@ -352,8 +354,6 @@ Public Class frmSetupRepositoryDb
                 'Make sure all text fields have data
                 If txtNewDBName.Text = "" Then
                     txtNewDBName.Focus()
-                    ' Keeps the form open after this Exit Sub, because the OK button's
-                    ' DialogResult would otherwise close it.
                     boolDonotClose = True
                     MsgBox("Please correct the database name and try again, or contact your database administrator for assistance", MsgBoxStyle.Information, "Invalid Entry")
                     Exit Sub

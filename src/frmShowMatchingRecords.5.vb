@@ -257,6 +257,7 @@ Partial Public Class frmShowMatchingRecords
 
                     ' Frees this query slot so the next table can be sent on it.
                     boolCheckForAsyncResults0 = False
+                    waitHandles(0) = New ManualResetEvent(False)
                     boolReadyToRunAsyncQuery0 = True
                     lblStatus.Text = ""
 
@@ -440,6 +441,7 @@ Partial Public Class frmShowMatchingRecords
                     intTableCountQueryJustCompleted = intDataGridViewsHighestIndex
 
                     boolCheckForAsyncResults1 = False
+                    waitHandles(1) = New ManualResetEvent(False)
                     boolReadyToRunAsyncQuery1 = True
                     lblStatus2.Text = ""
 

@@ -284,10 +284,15 @@ Module modGlobal
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Closes the shared connections and empties the connection pools, so that the next login
+    ''' opens new connections (pooled ones are dead after the server has restarted).
+    ''' </summary>
     Public Sub gCloseAllConnections()
         Try
             If gconnMaster.State <> ConnectionState.Closed Then gconnMaster.Close()
             If gconnRepository.State <> ConnectionState.Closed Then gconnRepository.Close()
+            SqlConnection.ClearAllPools()
         Catch ex As Exception
             gLogError("modGlobal")
         End Try
@@ -366,17 +371,95 @@ Module modGlobal
     ''' Sets gstrCreateDatabaseOK to "1" or "0". True on failure.
     ''' </summary>
     Public Function gGetCreateDatabaseOK() As Boolean
-        ' TODO(issue 4): body
+        Dim dr As SqlDataReader
+        Dim strQuery As String
         gstrCreateDatabaseOK = "0"
-        Return False
+        strQuery = Replace(My.Resources.PermissionMaint, "<<QUERYTYPE>>", "N'GetCreateDatabaseOK'")
+        strQuery = Replace(strQuery, "<<DATABASENAME>>", "NULL")
+        strQuery = Replace(strQuery, "<<OBJECTID>>", "NULL")
+        Try
+            dr = gExecuteQueryAndReturnDataReader(SqlQueryType.Master, strQuery, gconnMaster)
+            If dr Is Nothing Then Return True
+            While dr.Read
+                gstrCreateDatabaseOK = dr(0).ToString
+            End While
+            dr.Close()
+            Return False
+        Catch ex As Exception
+            MsgBox("Unexpected Error - " & Err.Description, MsgBoxStyle.Critical)
+            gLogError("modGlobal", strQuery)
+            Return True
+        End Try
     End Function
 
     ''' <summary>
     ''' Reloads the gstr_DB_* arrays, one entry a database. True on failure.
     ''' </summary>
     Public Function gGetDatabasePermissions() As Boolean
-        ' TODO(issue 4): body
-        Return False
+        ' PermissionMaint's columns: ID, name, the eight permission and repository flags, the
+        ' system database flag, state, user access and read-only. With no database, every array
+        ' keeps one "" entry.
+        Dim dr As SqlDataReader
+        Dim strQuery As String
+        Dim lstRows As New List(Of String())
+        Dim strRow() As String
+        Dim i, j As Integer
+        strQuery = Replace(My.Resources.PermissionMaint, "<<QUERYTYPE>>", "N'GetDatabasePermissions'")
+        strQuery = Replace(strQuery, "<<DATABASENAME>>", "NULL")
+        strQuery = Replace(strQuery, "<<OBJECTID>>", "NULL")
+        Try
+            dr = gExecuteQueryAndReturnDataReader(SqlQueryType.Master, strQuery, gconnMaster)
+            If dr Is Nothing Then Return True
+            While dr.Read
+                ReDim strRow(13)
+                For j = 0 To 13
+                    strRow(j) = dr(j).ToString
+                Next
+                lstRows.Add(strRow)
+            End While
+            dr.Close()
+            If lstRows.Count = 0 Then lstRows.Add(New String() {"", "", "", "", "", "", "", "", "", "", "", "", "", ""})
+
+            i = lstRows.Count - 1
+            ReDim gstr_DB_DatabaseID(i)
+            ReDim gstr_DB_DatabaseName(i)
+            ReDim gstr_DB_AlterAnySchemas(i)
+            ReDim gstr_DB_CreateTables(i)
+            ReDim gstr_DB_HasAccess(i)
+            ReDim gstr_DB_CanSelect(i)
+            ReDim gstr_DB_CanInsert(i)
+            ReDim gstr_DB_CanUpdate(i)
+            ReDim gstr_DB_CanDelete(i)
+            ReDim gstr_DB_Repository(i)
+            ReDim gstr_DB_SystemDatabaseInd(i)
+            ReDim gstr_DB_StateDesc(i)
+            ReDim gstr_DB_UserAccessDesc(i)
+            ReDim gstr_DB_IsReadOnly(i)
+            ReDim gstr_DB_DatabaseType(i)
+            For i = 0 To lstRows.Count - 1
+                strRow = lstRows(i)
+                gstr_DB_DatabaseID(i) = strRow(0)
+                gstr_DB_DatabaseName(i) = strRow(1)
+                gstr_DB_AlterAnySchemas(i) = strRow(2)
+                gstr_DB_CreateTables(i) = strRow(3)
+                gstr_DB_HasAccess(i) = strRow(4)
+                gstr_DB_CanSelect(i) = strRow(5)
+                gstr_DB_CanInsert(i) = strRow(6)
+                gstr_DB_CanUpdate(i) = strRow(7)
+                gstr_DB_CanDelete(i) = strRow(8)
+                gstr_DB_Repository(i) = strRow(9)
+                gstr_DB_SystemDatabaseInd(i) = strRow(10)
+                gstr_DB_StateDesc(i) = strRow(11)
+                gstr_DB_UserAccessDesc(i) = strRow(12)
+                gstr_DB_IsReadOnly(i) = strRow(13)
+                gstr_DB_DatabaseType(i) = ""
+            Next
+            Return False
+        Catch ex As Exception
+            MsgBox("Unexpected Error - " & Err.Description, MsgBoxStyle.Critical)
+            gLogError("modGlobal", strQuery)
+            Return True
+        End Try
     End Function
 
     ''' <summary>
@@ -384,19 +467,67 @@ Module modGlobal
     ''' objects are missing or old.
     ''' </summary>
     Public Function gTestRepositoryDatabaseConnection(ByVal boolValidate As Boolean) As Boolean
-        ' TODO(issue 5): body
+        ' Opens the repository connection; with boolValidate the stored RepositoryVersion must
+        ' also equal gstrBackendVersion. Every failure is quiet: the callers create the
+        ' repository or show their own message.
+        Dim cmd As SqlCommand
         gboolConnectedToRepositoryDatabase = False
-        Return True
+        If gstrRepositoryDatabaseName = "" Then Return True
+        Try
+            OpenConnection(SqlQueryType.Action, gconnRepository)
+            If boolValidate Then
+                cmd = New SqlCommand("IF OBJECT_ID(N'SQLLocator.RepositorySetting') IS NOT NULL " & _
+                    "SELECT SettingValue FROM SQLLocator.RepositorySetting WHERE SettingName = N'RepositoryVersion'", gconnRepository)
+                If cmd.ExecuteScalar() & "" <> gstrBackendVersion Then Return True
+            End If
+            gboolConnectedToRepositoryDatabase = True
+            Return False
+        Catch ex As Exception
+            gLogError("modGlobal")
+            Return True
+        End Try
     End Function
 
+    ''' <summary>
+    ''' Makes the schema SQLLocator and the repository tables where missing. True on failure.
+    ''' </summary>
     Public Function gCreateRepositoryTables() As Boolean
-        ' TODO(issue 5): body
-        Return True
+        If gExecuteQueryAndReturnNothing(SqlQueryType.Action, My.Resources.SchemaName) Then Return True
+        If gstrRepositoryDatabaseName = "tempdb" Then
+            Return gExecuteQueryAndReturnNothing(SqlQueryType.Action, My.Resources.SchemasTempdb)
+        Else
+            Return gExecuteQueryAndReturnNothing(SqlQueryType.Action, My.Resources.Schemas)
+        End If
     End Function
 
+    ''' <summary>
+    ''' Adds the default rows that are missing: data types, special characters, noise words, word
+    ''' endings and settings, the last with the repository version. True on failure.
+    ''' </summary>
     Public Function gPrepopulateRepositoryTables() As Boolean
-        ' TODO(issue 5): body
-        Return True
+        Dim strQuery(4) As String
+        Dim i As Integer
+        If gstrRepositoryDatabaseName = "tempdb" Then
+            strQuery(0) = My.Resources.DataTypeSetupTempdb
+            strQuery(1) = My.Resources.CharacterMapSetupTempdb
+            strQuery(2) = My.Resources.NoiseWordSetupTempdb
+            strQuery(3) = My.Resources.WordEndingSetupTempdb
+            strQuery(4) = My.Resources.RepositorySettingSetupTempdb
+        Else
+            strQuery(0) = My.Resources.DataTypeSetup
+            strQuery(1) = My.Resources.CharacterMapSetup
+            strQuery(2) = My.Resources.NoiseWordSetup
+            strQuery(3) = My.Resources.WordEndingSetup
+            strQuery(4) = My.Resources.RepositorySettingSetup
+        End If
+        For i = 0 To 4
+            strQuery(i) = Replace(strQuery(i), "<<QUERYTYPE>>", "N'Prepopulate'")
+            strQuery(i) = Replace(strQuery(i), "<<NOISEWORD>>", "NULL")
+            strQuery(i) = Replace(strQuery(i), "<<ENDING>>", "NULL")
+            strQuery(i) = Replace(strQuery(i), "<<SETTINGVALUE>>", "N'" & gstrBackendVersion & "'")
+            If gExecuteQueryAndReturnNothing(SqlQueryType.Action, strQuery(i)) Then Return True
+        Next
+        Return False
     End Function
 
     ''' <summary>

@@ -20,7 +20,7 @@ Public Class StartTests
                 AddHandler tick.Tick,
                     Sub()
                         For Each frm As Form In Application.OpenForms.Cast(Of Form).ToList()
-                            If frm Is SQLLocator.My.MyProject.Forms.frmMain OrElse Not frm.Visible OrElse Not answered.Add(frm) Then Continue For
+                            If frm Is SQLLocator.My.MyProject.Forms.frmMain OrElse frm.InvokeRequired OrElse Not frm.Visible OrElse Not answered.Add(frm) Then Continue For
                             titles.Add(frm.Text)
                             For Each box As TextBox In frm.Controls.OfType(Of TextBox)()
                                 box.Text = "MADE-UP-1234-5678"
@@ -33,6 +33,7 @@ Public Class StartTests
                 tick.Dispose()
             End Sub)
 
+        StartAsNewUser()   ' a fresh start: earlier tests may have left the globals connected
         Registry.CurrentUser.CreateSubKey("Software\SQLLocator").DeleteValue("LicenseKey", False)
         ui.IsBackground = True
         ui.SetApartmentState(ApartmentState.STA)

@@ -1,4 +1,4 @@
--- BrowseDatabase: a summary row, then per table/view a description, a header (column types) and its first rows (placeholders <<DATABASENAME>>, <<OBJECTIDLIST>>, <<OBJECTTYPE>>, <<TOPROWS>>, <<ORDERBY>>, <<ASCENDING>>)
+-- BrowseDatabase: a summary row, then per table/view a description, a header (column types) and its first rows (placeholders DATABASENAME, OBJECTIDLIST, OBJECTTYPE, TOPROWS, ORDERBY, ASCENDING)
 SET NOCOUNT ON;
 DECLARE @DatabaseName nvarchar(128); SET @DatabaseName = <<DATABASENAME>>;
 DECLARE @ObjectIDList nvarchar(max); SET @ObjectIDList = <<OBJECTIDLIST>>;

@@ -7,14 +7,10 @@ IF @QueryType = N'Prepopulate'
 BEGIN
     DECLARE @Map TABLE (CharacterName nvarchar(100), Character1Ascii int, Character2Ascii int);
     INSERT INTO @Map (CharacterName, Character1Ascii, Character2Ascii)
-    SELECT N'Carriage Return + Line Feed', 13, 10
-    UNION ALL SELECT N'Carriage Return', 13, NULL
-    UNION ALL SELECT N'Line Feed', 10, NULL
-    UNION ALL SELECT N'Tab', 9, NULL
-    UNION ALL SELECT N'Vertical Tab', 11, NULL
-    UNION ALL SELECT N'Form Feed', 12, NULL
-    UNION ALL SELECT N'Null', 0, NULL
-    UNION ALL SELECT N'Non-Breaking Space', 160, NULL;
+    SELECT N'carriage return + line feed combo', 13, 10
+    UNION ALL SELECT N'carriage return', 13, NULL
+    UNION ALL SELECT N'line feed', 10, NULL
+    UNION ALL SELECT N'horizontal tabulation', 9, NULL;
     INSERT INTO SQLLocator.CharacterMap (CharacterName, Character1Ascii, Character2Ascii)
     SELECT m.CharacterName, m.Character1Ascii, m.Character2Ascii FROM @Map m
     WHERE NOT EXISTS (SELECT 1 FROM SQLLocator.CharacterMap c WHERE c.CharacterName = m.CharacterName);

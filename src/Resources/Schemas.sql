@@ -47,7 +47,7 @@ IF OBJECT_ID(N'SQLLocator.DBObject') IS NULL
         DatabaseName nvarchar(128) NOT NULL, OwnerName nvarchar(128) NOT NULL, ObjectName nvarchar(128) NOT NULL,
         ObjectType nvarchar(10) NOT NULL, SourceObjectID int NULL, RowsCount bigint NULL,
         SearchTextInd int NOT NULL DEFAULT 0, SearchNumericRangeInd int NOT NULL DEFAULT 0, SearchDateRangeInd int NOT NULL DEFAULT 0,
-        ExistenceQuery nvarchar(max) NULL, CountQuery nvarchar(max) NULL, DataQuery nvarchar(max) NULL,
+        WhereClause nvarchar(max) NULL, ExistenceQuery nvarchar(max) NULL, CountQuery nvarchar(max) NULL, DataQuery nvarchar(max) NULL,
         FoundInd int NULL, FoundCount int NULL, RetrievedRowCount int NULL, DataTableName nvarchar(128) NULL,
         CheckExistStart datetime NULL, CheckExistEnd datetime NULL, GetRowCountsStart datetime NULL, GetRowCountsEnd datetime NULL,
         GetDataStart datetime NULL, GetDataEnd datetime NULL);
@@ -56,7 +56,7 @@ IF OBJECT_ID(N'SQLLocator.DBObjectColumn') IS NULL
         TypeName nvarchar(128) NOT NULL, TypeDeclaration nvarchar(200) NOT NULL, IsNullable int NOT NULL DEFAULT 1,
         SearchKind char(1) NULL, IsSearched int NOT NULL DEFAULT 0, IsDateFilter int NOT NULL DEFAULT 0, IsUniqueKey int NOT NULL DEFAULT 0,
         StoredColumnName nvarchar(128) NOT NULL, MatchColumnName nvarchar(128) NOT NULL, ColumnExpression nvarchar(400) NULL,
-        MatchExpression nvarchar(max) NULL, PRIMARY KEY (DBObjectID, ColumnOrder));
+        MatchCondition nvarchar(max) NULL, MatchExpression nvarchar(max) NULL, PRIMARY KEY (DBObjectID, ColumnOrder));
 IF OBJECT_ID(N'SQLLocator.DBObjectIndexColumn') IS NULL
     CREATE TABLE SQLLocator.DBObjectIndexColumn (DBObjectID int NOT NULL, IndexName nvarchar(128) NOT NULL, IsPrimaryKey int NOT NULL,
         KeyOrdinal int NOT NULL, ColumnOrder int NOT NULL, ColumnName nvarchar(128) NOT NULL, PRIMARY KEY (DBObjectID, IndexName, KeyOrdinal));
@@ -67,4 +67,14 @@ IF OBJECT_ID(N'SQLLocator.ExecutionEstimate') IS NULL
 -- == end section: search ==
 
 -- == section: output ==
+-- ScriptObject: per found object with stored rows (PopulatePKWhereColumnList, PopulatePKCaseColumnList), the key used
+-- (NULL: no primary key or unique index, the object is left out of the scripts) and two expressions over its stored-rows
+-- table: WhereExpression gives a row's key condition, SetExpression the SET list of its matched cells (UPDATE).
+IF OBJECT_ID(N'SQLLocator.ScriptObject') IS NULL
+    CREATE TABLE SQLLocator.ScriptObject (DBObjectID int NOT NULL PRIMARY KEY, ProjectID int NOT NULL, KeyIndexName nvarchar(128) NULL,
+        WhereExpression nvarchar(max) NULL, SetExpression nvarchar(max) NULL);
+-- ScriptLine: the built SELECT/UPDATE/DELETE scripts (BuildQueryFor*), one line each with its own CR+LF, read by RunQueryFor*.
+IF OBJECT_ID(N'SQLLocator.ScriptLine') IS NULL
+    CREATE TABLE SQLLocator.ScriptLine (ProjectID int NOT NULL, ScriptType nvarchar(10) NOT NULL, LineNumber int NOT NULL,
+        LineText nvarchar(max) NOT NULL, PRIMARY KEY (ProjectID, ScriptType, LineNumber));
 -- == end section: output ==

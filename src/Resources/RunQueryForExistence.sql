@@ -1,0 +1,26 @@
+-- RunQueryForExistence: RERUN 1 runs one object's existence query, records its found flag and timing and returns the flag; RERUN 0 returns the stored flags of all the project's objects (placeholders PROJECTID, DBOBJECTID, RERUN)
+SET NOCOUNT ON;
+DECLARE @ProjectID int, @DBObjectID int, @Rerun int;
+SET @ProjectID = <<PROJECTID>>;
+SET @DBObjectID = <<DBOBJECTID>>;
+SET @Rerun = <<RERUN>>;
+DECLARE @sql nvarchar(max), @NumberFrom decimal(38,10), @NumberTo decimal(38,10), @DateFrom datetime, @DateTo datetime;
+DECLARE @FilterFrom datetime, @FilterTo datetime;
+
+IF @Rerun = 1
+BEGIN
+    SELECT @NumberFrom = NumberFrom, @NumberTo = NumberTo, @DateFrom = DateFrom, @DateTo = DateTo,
+        @FilterFrom = DateFilterFrom, @FilterTo = DateFilterTo
+    FROM SQLLocator.ProjectSearchClause WHERE ProjectID = @ProjectID;
+    SELECT @sql = ExistenceQuery FROM SQLLocator.DBObject WHERE DBObjectID = @DBObjectID AND ProjectID = @ProjectID;
+    UPDATE SQLLocator.DBObject SET FoundInd = NULL, CheckExistStart = GETDATE(), CheckExistEnd = NULL
+    WHERE DBObjectID = @DBObjectID AND ProjectID = @ProjectID;
+    IF @sql IS NOT NULL
+        EXEC sp_executesql @sql, N'@DBObjectID int, @ProjectID int, @NumberFrom decimal(38,10), @NumberTo decimal(38,10), @DateFrom datetime, @DateTo datetime, @FilterFrom datetime, @FilterTo datetime',
+            @DBObjectID = @DBObjectID, @ProjectID = @ProjectID, @NumberFrom = @NumberFrom, @NumberTo = @NumberTo,
+            @DateFrom = @DateFrom, @DateTo = @DateTo, @FilterFrom = @FilterFrom, @FilterTo = @FilterTo;
+    UPDATE SQLLocator.DBObject SET CheckExistEnd = GETDATE() WHERE DBObjectID = @DBObjectID AND ProjectID = @ProjectID;
+    SELECT FoundInd FROM SQLLocator.DBObject WHERE DBObjectID = @DBObjectID AND ProjectID = @ProjectID;
+END
+ELSE
+    SELECT DBObjectID, FoundInd FROM SQLLocator.DBObject WHERE ProjectID = @ProjectID ORDER BY DBObjectID;
