@@ -729,7 +729,7 @@ Public Class frmBrowseDatabase
                                 ' intRowCounter equals the grid row count and intColumnCounter the
                                 ' grid column count. The whole array reaches the sheet in one
                                 ' Range assignment instead of one COM call per cell.
-                                xlApp.Range("A2").Resize(intRowCounter, intColumnCounter).Value = xlValues
+                                xlApp.Range("A2").Resize(intRowCounter, intColumnCounter + 1).Value = xlValues
 
                                 'turn updating back to default and display completion status.
                                 xlApp.Range("A1").Value = ""

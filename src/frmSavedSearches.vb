@@ -116,8 +116,8 @@ Public Class frmSavedSearches
                 .Columns(12).Name = "Results Archived"
 
                 'Set column width
-                .Columns(0).Width = 0
-                .Columns(1).Width = 0
+                .Columns(0).Width = 5
+                .Columns(1).Width = 5
                 ' The visible fractions 0.1, 0.25, 0.3, 0.15, 0.1 and 0.1 add up to the whole grid
                 ' width, less 8 pixels per column. On a 739-pixel grid, 0.25 gives 184.75 - 8 =
                 ' 176.75, rounded to 177. Widths are set once here and not recomputed on resize.
@@ -126,11 +126,11 @@ Public Class frmSavedSearches
                 .Columns(4).Width = CInt((0.3 * Me.grdSaveSearches.Width) - 8)
                 .Columns(5).Width = CInt((0.15 * Me.grdSaveSearches.Width) - 8)
                 .Columns(6).Width = CInt((0.1 * Me.grdSaveSearches.Width) - 8)
-                .Columns(7).Width = 0
-                .Columns(8).Width = 0
-                .Columns(9).Width = 0
-                .Columns(10).Width = 0
-                .Columns(11).Width = 0
+                .Columns(7).Width = 5
+                .Columns(8).Width = 5
+                .Columns(9).Width = 5
+                .Columns(10).Width = 5
+                .Columns(11).Width = 5
                 .Columns(12).Width = CInt((0.1 * Me.grdSaveSearches.Width) - 8)
 
                 'Set fields that will be hidden.

@@ -107,7 +107,7 @@ Public Class frmSelectUsersForSharing
                 .Sort(.Columns(1), System.ComponentModel.ListSortDirection.Ascending)
                 ' Column 0 must stay first and hidden, because the save reads the id from
                 ' Cells(0).
-                .Columns(0).Width = 0	'Hide the RepositoryUserID Column
+                .Columns(0).Width = 5	'Hide the RepositoryUserID Column
                 .Columns(0).Visible = False	'Hide the RepositoryUserID Column
                 .SelectionMode = DataGridViewSelectionMode.FullRowSelect
                 .MultiSelect = True
@@ -121,7 +121,7 @@ Public Class frmSelectUsersForSharing
                 .Columns(0).Name = "RepositoryUserID"
                 .Columns(1).Name = "User"
                 .Sort(.Columns(1), System.ComponentModel.ListSortDirection.Ascending)
-                .Columns(0).Width = 0	'Hide the RepositoryUserID Column
+                .Columns(0).Width = 5	'Hide the RepositoryUserID Column
                 .Columns(0).Visible = False	'Hide the RepositoryUserID Column
                 .SelectionMode = DataGridViewSelectionMode.FullRowSelect
                 .MultiSelect = True

@@ -17,6 +17,8 @@ Public Module TestSupport
     Public ReadOnly Server As String = Environment.GetEnvironmentVariable("SQLLOCATOR_SERVER")
     Public ReadOnly Login As String = Environment.GetEnvironmentVariable("SQLLOCATOR_LOGIN")
     Public ReadOnly Password As String = Environment.GetEnvironmentVariable("SQLLOCATOR_PASSWORD")
+    Public ReadOnly Login2 As String = Environment.GetEnvironmentVariable("SQLLOCATOR_LOGIN2")
+    Public ReadOnly Password2 As String = Environment.GetEnvironmentVariable("SQLLOCATOR_PASSWORD2")
 
     ''' <summary>
     ''' Runs the action on a new STA thread. Each modal form (dialog or message box) of that thread
@@ -116,18 +118,19 @@ Public Module TestSupport
         gstrRepositoryDatabaseName = ""
         gboolConnectedToServer = False
         gboolConnectedToRepositoryDatabase = False
+        gboolSuppressViewTip = False
     End Sub
 
     ''' <summary>
     ''' Answers frmServerLogin as a user would: the stand-in's address (or strServer), SQL Server Authentication,
     ''' the login and the password, then Connect. False for any other form.
     ''' </summary>
-    Public Function FillLogin(ByVal frm As Form, Optional ByVal strPassword As String = Nothing, Optional ByVal strServer As String = Nothing) As Boolean
+    Public Function FillLogin(ByVal frm As Form, Optional ByVal strPassword As String = Nothing, Optional ByVal strServer As String = Nothing, Optional ByVal strLogin As String = Nothing) As Boolean
         Dim login As frmServerLogin = TryCast(frm, frmServerLogin)
         If login Is Nothing Then Return False
         login.cmbServers.Text = If(strServer, Server)
         login.cmbAuthentication.Text = "SQL Server Authentication"
-        login.txtUsername.Text = TestSupport.Login
+        login.txtUsername.Text = If(strLogin, TestSupport.Login)
         login.txtPassword.Text = If(strPassword, Password)
         Click(login.btnOK)
         Return True
@@ -137,7 +140,7 @@ Public Module TestSupport
     ''' File > Connect to SQL Server as a new user: logs in, and cancels the repository dialog that
     ''' follows. Returns the titles of the dialogs answered.
     ''' </summary>
-    Public Function LogInAsNewUser() As List(Of String)
+    Public Function LogInAsNewUser(Optional ByVal strLogin As String = Nothing, Optional ByVal strPassword As String = Nothing) As List(Of String)
         StartAsNewUser()
         Return OnUi(Sub() CallHandler(SQLLocator.My.MyProject.Forms.frmMain, "mnuConnectSQL_Click"),
                     Function(frm)
@@ -145,7 +148,7 @@ Public Module TestSupport
                             Click(CType(frm, frmSetupRepositoryDb).Cancel_Button)
                             Return True
                         End If
-                        Return FillLogin(frm)
+                        Return FillLogin(frm, strPassword, Nothing, strLogin)
                     End Function)
     End Function
 
@@ -153,9 +156,9 @@ Public Module TestSupport
     ''' Logs in as a new user, then File > Connect to Repository Database: the named database (made
     ''' empty first if missing) becomes the repository, set up on first use.
     ''' </summary>
-    Public Sub UseRepository(ByVal strDatabase As String)
+    Public Sub UseRepository(ByVal strDatabase As String, Optional ByVal strLogin As String = Nothing, Optional ByVal strPassword As String = Nothing)
         Sql("IF DB_ID(N'" & strDatabase & "') IS NULL CREATE DATABASE [" & strDatabase & "]")
-        LogInAsNewUser()
+        LogInAsNewUser(strLogin, strPassword)
         OnUi(Sub() CallHandler(SQLLocator.My.MyProject.Forms.frmMain, "mnuConnectRepository_Click"),
              Function(frm)
                  Dim setup As frmSetupRepositoryDb = TryCast(frm, frmSetupRepositoryDb)
@@ -167,6 +170,17 @@ Public Module TestSupport
              End Function)
         Assert.True(gboolConnectedToRepositoryDatabase AndAlso gstrRepositoryDatabaseName = strDatabase, strDatabase)
     End Sub
+
+    ''' <summary>
+    ''' Answers Mono's Save As or Open file dialog as a user would: the path typed as the file name, then
+    ''' Save or Open. False for any other form.
+    ''' </summary>
+    Public Function FillFileDialog(ByVal frm As Form, ByVal strPath As String) As Boolean
+        If frm.GetType().Name <> "DialogForm" Then Return False
+        frm.Controls.OfType(Of ComboBox)().Last(Function(c) c.GetType() Is GetType(ComboBox)).Text = strPath
+        Click(frm.Controls.OfType(Of Button)().First(Function(b) b.Text = "Save" OrElse b.Text = "Open"))
+        Return True
+    End Function
 
     ''' <summary>Runs SQL on the stand-in's (or strServer's) master database outside the program (set-up and checks).</summary>
     Public Function Sql(ByVal strQuery As String, Optional ByVal strServer As String = Nothing) As Object

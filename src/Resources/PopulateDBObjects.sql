@@ -11,6 +11,7 @@ SELECT @Kind = SearchKind, @DateFilter = DateFilter, @IncludeTables = IncludeTab
 FROM SQLLocator.ProjectSearchClause WHERE ProjectID = @ProjectID;
 IF @Kind IS NULL
     RETURN;
+UPDATE SQLLocator.Project SET LastRanDate = GETDATE() WHERE ProjectID = @ProjectID;
 
 -- The previous run's stored rows and catalogue go.
 SET @SchemaName = N'SQLLocatorProject' + CAST(@ProjectID AS nvarchar(20));

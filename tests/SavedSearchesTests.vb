@@ -1,0 +1,212 @@
+Imports System.Drawing
+Imports System.Windows.Forms
+Imports Xunit
+
+Public Class SavedSearchesTests
+
+    Const DB As String = "SavedSearchesTestsData"
+    Const REPO As String = "SavedSearchesTestsRepo"
+    ' What each run showed: "run" for the search itself, "archive" for Get Archived Results.
+    Private ReadOnly seen As New Dictionary(Of String, List(Of String))
+    Private strPhase As String = ""
+
+    ''' <summary>
+    ''' Issue 11, as new users behind the licence check, with two SQL logins and three saved searches
+    ''' of the first, one run through Get Data and the three scripts: File > Open Saved Searches lists
+    ''' the three newest first and Display the most recent 2 shows two; Rename renames; Edit
+    ''' Definition opens the saved definition; Get Archived Results, after the tables' data changed,
+    ''' shows the run's found and not-found lists, rows and scripts; Delete removes a search and its
+    ''' stored results; Shared... with the second login lists the search for that login as shared.
+    ''' </summary>
+    <Fact>
+    Public Sub ListRenameEditArchiveDeleteAndShare()
+        Dim saved As frmSavedSearches = Nothing
+        Dim lists As New List(Of String)
+        Dim strDefinition As String = ""
+
+        Sql("IF DB_ID(N'" & REPO & "') IS NOT NULL DROP DATABASE " & REPO)
+        Sql("IF DB_ID(N'" & DB & "') IS NOT NULL DROP DATABASE " & DB)
+        Sql("CREATE DATABASE " & DB)
+        Sql("CREATE TABLE " & DB & ".dbo.Person (PersonID int PRIMARY KEY, LastName nvarchar(30))")
+        Sql("INSERT INTO " & DB & ".dbo.Person VALUES (1, N'Smith'); INSERT INTO " & DB & ".dbo.Person VALUES (2, N'Jones')")
+        Sql("CREATE TABLE " & DB & ".dbo.Plain (PlainID int PRIMARY KEY, Body nvarchar(30))")
+        Sql("INSERT INTO " & DB & ".dbo.Plain VALUES (1, N'nothing')")
+        UseRepository(REPO)
+
+        For Each strSearch As String In {"A:jones", "B:nothing", "C:smith"}
+            strPhase = "run" & strSearch.Substring(0, 1)
+            OnUi(Sub()
+                     CallHandler(SQLLocator.My.MyProject.Forms.frmMain, "mnuNewSearch_Click")
+                     Dim def As FrmSearchDefinition = SQLLocator.My.MyProject.Forms.FrmSearchDefinition
+                     CallHandler(def, "btnEditDatabases_Click")
+                     def.txtSearchName.Text = "Search " & strSearch.Substring(0, 1)
+                     def.rdoSearchText.Checked = True
+                     def.cboWordSearch.SelectedIndex = 0
+                     def.txtText.Text = strSearch.Substring(2)
+                     def.chkCaseInsensitive.Checked = True
+                     CallHandler(def, "btnSearch_Click")
+                     def.Close()
+                 End Sub, AddressOf Answer)
+        Next
+        Sql("UPDATE " & DB & ".dbo.Person SET LastName = N'Changed' WHERE PersonID = 1; INSERT INTO " & DB & ".dbo.Plain VALUES (2, N'smith now')")
+
+        OnUi(Sub()
+                 CallHandler(SQLLocator.My.MyProject.Forms.frmMain, "mnuSavedSearches_Click")
+                 saved = SQLLocator.My.MyProject.Forms.frmSavedSearches
+                 lists.Add(Names(saved))
+                 saved.numMaxArchivedSearches.Value = 2
+                 CallHandler(saved, "numMaxArchivedSearches_Leave")
+                 lists.Add(Names(saved))
+                 saved.numMaxArchivedSearches.Value = 50
+                 CallHandler(saved, "numMaxArchivedSearches_Leave")
+                 SelectSearch(saved, "Search B")
+                 CallHandler(saved, "btnRename_Click")
+                 lists.Add(Names(saved))
+                 SelectSearch(saved, "Search A")
+                 CallHandler(saved, "btnEditDefinition_Click")
+                 SelectSearch(saved, "Search C")
+                 CallHandler(saved, "btnShared_Click")
+                 lists.Add(String.Join(",", saved.grdSaveSearches.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(3).Value & "=" & r.Cells(6).Value & "/" & r.Cells(12).Value)))
+                 strPhase = "archive"
+                 SelectSearch(saved, "Search C")
+                 CallHandler(saved, "btnArchive_Click")
+                 SelectSearch(saved, "Search A")
+                 CallHandler(saved, "btnDelete_Click")
+                 lists.Add(Names(saved))
+                 saved.Close()
+             End Sub,
+             Function(frm)
+                 If frm.Text = "Renaming Search" Then
+                     frm.Controls.OfType(Of TextBox)().First().Text = "Search B2"
+                     Click(FindButton(frm, "OK"))
+                     Return True
+                 End If
+                 Dim share As frmSelectUsersForSharing = TryCast(frm, frmSelectUsersForSharing)
+                 If share IsNot Nothing Then
+                     For Each r As DataGridViewRow In share.grdAvailable.Rows
+                         r.Selected = r.Cells.Cast(Of DataGridViewCell).Any(Function(c) CStr(c.Value) = Login2)
+                     Next
+                     Click(share.btnAddSingle)
+                     Click(share.OK_Button)
+                     Return True
+                 End If
+                 Dim def As FrmSearchDefinition = TryCast(frm, FrmSearchDefinition)
+                 If def IsNot Nothing AndAlso strPhase <> "archive" Then
+                     strDefinition = def.txtSearchName.Text & "|" & def.txtText.Text
+                     Later(Sub() CallHandler(def, "btnClose_Click"))
+                     Return True
+                 ElseIf def IsNot Nothing Then
+                     Later(Sub()
+                               CallHandler(def, "btnSearch_Click")
+                               def.Close()
+                           End Sub)
+                     Return True
+                 End If
+                 Return Answer(frm)
+             End Function)
+
+        Assert.Equal("Search C,Search B,Search A", lists(0))
+        Assert.Equal("Search C,Search B", lists(1))
+        Assert.Equal("Search C,Search B2,Search A", lists(2))
+        Assert.Equal("Search A|jones", strDefinition)
+        Assert.Equal("Search C=True/True,Search B2=False/True,Search A=False/True", lists(3))
+        Assert.Equal(seen("runC"), seen("archive"))
+        Assert.Contains("found: Person", seen("archive"))
+        Assert.Contains("not found: Plain", seen("archive"))
+        Assert.Contains("1|Smith", seen("archive"))
+        Assert.True(seen("archive").Any(Function(l) l.Contains("SET [LastName] = REPLACE(") AndAlso l.Contains("N'Smyth')")))
+        Assert.Equal("Search C,Search B2", lists(4))
+        Assert.Equal(0, Sql("SELECT COUNT(*) FROM " & REPO & ".SQLLocator.DBObject o JOIN " & REPO & ".SQLLocator.Project p ON p.ProjectID = o.ProjectID WHERE p.ProjectName = N'Search A'") + Sql("SELECT COUNT(*) FROM " & REPO & ".SQLLocator.Project WHERE ProjectName = N'Search A'"))
+        Assert.Equal(1, Sql("SELECT COUNT(*) FROM " & REPO & ".SQLLocator.DBObject o JOIN " & REPO & ".SQLLocator.Project p ON p.ProjectID = o.ProjectID WHERE p.ProjectName = N'Search C' AND o.ObjectName = N'Person' AND o.FoundInd = 1"))
+
+        ' The second login sees the shared search, marked shared, and none of the others.
+        UseRepository(REPO, Login2, Password2)
+        OnUi(Sub()
+                 CallHandler(SQLLocator.My.MyProject.Forms.frmMain, "mnuSavedSearches_Click")
+                 saved = SQLLocator.My.MyProject.Forms.frmSavedSearches
+                 lists.Add(String.Join(",", saved.grdSaveSearches.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(3).Value & "=" & r.Cells(2).Value & "/" & r.Cells(6).Value)))
+                 saved.Close()
+             End Sub)
+        Assert.Equal("Search C=" & Login & "/True", lists(5))
+    End Sub
+
+    Private Function Names(ByVal saved As frmSavedSearches) As String
+        Return String.Join(",", saved.grdSaveSearches.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(3).Value)))
+    End Function
+
+    Private Sub SelectSearch(ByVal saved As frmSavedSearches, ByVal strName As String)
+        saved.grdSaveSearches.ClearSelection()
+        saved.grdSaveSearches.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(3).Value) = strName).Selected = True
+    End Sub
+
+    ''' <summary>
+    ''' Answers the search chain: the database, the summary (noted; Get Data for smith), the data
+    ''' (noted), the three scripts (noted; "Smyth" as the new value).
+    ''' </summary>
+    Private Function Answer(ByVal frm As Form) As Boolean
+        Dim lines As List(Of String) = Nothing
+        If Not seen.TryGetValue(strPhase, lines) Then lines = New List(Of String) : seen(strPhase) = lines
+        Dim dbs As frmSelectDatabases = TryCast(frm, frmSelectDatabases)
+        If dbs IsNot Nothing Then
+            dbs.lstAvailable.ClearSelected()
+            dbs.lstAvailable.SetSelected(dbs.lstAvailable.Items.IndexOf(DB), True)
+            Click(dbs.btnAddSingle)
+            Click(dbs.OK_Button)
+            Return True
+        End If
+        Dim summary As frmSearchSummary = TryCast(frm, frmSearchSummary)
+        If summary IsNot Nothing Then
+            Later(Sub()
+                      PumpUntil(Function() summary.lblStatus.Text = "Status: Done." AndAlso Not summary.Timer4.Enabled)
+                      For Each r As DataGridViewRow In summary.grdFound.Rows : lines.Add("found: " & CStr(r.Cells(4).Value)) : Next
+                      For Each r As DataGridViewRow In summary.grdNotFound.Rows : lines.Add("not found: " & CStr(r.Cells(4).Value)) : Next
+                      If strPhase = "runC" OrElse strPhase = "archive" Then CallHandler(summary, "btnGetData_Click")
+                      summary.Close()
+                  End Sub)
+            Return True
+        End If
+        Dim pick As frmSelectTablesForData = TryCast(frm, frmSelectTablesForData)
+        If pick IsNot Nothing Then
+            Later(Sub()
+                      CallHandler(pick, "ShowData_Click")
+                      pick.Close()
+                  End Sub)
+            Return True
+        End If
+        Dim smr As frmShowMatchingRecords = TryCast(frm, frmShowMatchingRecords)
+        If smr IsNot Nothing Then
+            Later(Sub()
+                      PumpUntil(Function() smr.btnZoomIn.Enabled AndAlso Not smr.TimerTrackData.Enabled)
+                      For Each grid As DataGridView In smr.Panel1.Controls.OfType(Of DataGridView)()
+                          For Each row As DataGridViewRow In grid.Rows
+                              lines.Add(String.Join("|", row.Cells.Cast(Of DataGridViewCell).Skip(1).Select(Function(c) c.Value)))
+                          Next
+                      Next
+                      CallHandler(smr, "btnScriptSelect_Click")
+                      CallHandler(smr, "btnScriptUpdates_Click")
+                      CallHandler(smr, "btnScriptDeletes_Click")
+                      smr.Close()
+                  End Sub)
+            Return True
+        End If
+        Dim replace As frmSetReplaceWith = TryCast(frm, frmSetReplaceWith)
+        If replace IsNot Nothing Then
+            Later(Sub()
+                      If Not gboolInArchiveMode Then replace.txtReplaceText.Text = "Smyth"
+                      CallHandler(replace, "OK_Button_Click")
+                  End Sub)
+            Return True
+        End If
+        Dim scripted As frmScripted = TryCast(frm, frmScripted)
+        If scripted IsNot Nothing Then
+            Later(Sub()
+                      PumpUntil(Function() scripted.ToolStripStatus.Text = "Status: Done." AndAlso Not scripted.Timer3.Enabled)
+                      lines.AddRange(scripted.RichTextBox1.Text.Split(New String() {vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries))
+                      CallHandler(scripted, "btnClose_Click")
+                  End Sub)
+            Return True
+        End If
+        Return False
+    End Function
+
+End Class
