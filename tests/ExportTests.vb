@@ -37,15 +37,7 @@ Public Class ExportTests
         UseRepository("ExportTestsRepo")
 
         OnUi(Sub()
-                 CallHandler(SQLLocator.My.MyProject.Forms.frmMain, "mnuNewSearch_Click")
-                 Dim def As FrmSearchDefinition = SQLLocator.My.MyProject.Forms.FrmSearchDefinition
-                 CallHandler(def, "btnEditDatabases_Click")
-                 def.rdoSearchText.Checked = True
-                 def.cboWordSearch.SelectedIndex = 0
-                 def.txtText.Text = "smith"
-                 def.chkCaseInsensitive.Checked = True
-                 CallHandler(def, "btnSearch_Click")
-                 def.Close()
+                 SearchText("smith")
 
                  ' Browse Database, all three tables, then its exports.
                  CallHandler(SQLLocator.My.MyProject.Forms.frmMain, "mnuBrowseDatabase_Click")
@@ -121,52 +113,23 @@ Public Class ExportTests
 
     ''' <summary>Answers the dialogs of the search and export chain as a user would.</summary>
     Private Function Answer(ByVal frm As Form) As Boolean
-        Dim dbs As frmSelectDatabases = TryCast(frm, frmSelectDatabases)
-        If dbs IsNot Nothing Then
-            dbs.lstAvailable.ClearSelected()
-            dbs.lstAvailable.SetSelected(dbs.lstAvailable.Items.IndexOf(DB), True)
-            Click(dbs.btnAddSingle)
-            Click(dbs.OK_Button)
-            Return True
-        End If
-        Dim summary As frmSearchSummary = TryCast(frm, frmSearchSummary)
-        If summary IsNot Nothing Then
-            Later(Sub()
-                      PumpUntil(Function() summary.lblStatus.Text = "Status: Done." AndAlso Not summary.Timer4.Enabled)
-                      CallHandler(summary, "btnGetRowCounts_Click")
-                      PumpUntil(Function() Not (summary.Timer5.Enabled Or summary.Timer6.Enabled Or summary.TimerTrackCounts.Enabled))
-                      Dim strSummary As String = Path.Combine(Path.GetTempPath(), "ExportTests", "summary")
-                      Export(summary, "btnSaveToFiles_Click", summary.TimerExport, "Excel", "")
-                      Export(summary, "btnSaveToFiles_Click", summary.TimerExport, "XML", Path.Combine(strSummary, "Summary.xml"))
-                      Export(summary, "btnSaveToFiles_Click", summary.TimerExport, "Tab", Path.Combine(strSummary, "Summary.txt"))
-                      Export(summary, "btnSaveToFiles_Click", summary.TimerExport, "Fixed", Path.Combine(strSummary, "Fixed.txt"))
-                      Export(summary, "btnSaveToFiles_Click", summary.TimerExport, "Database", "")
-                      CallHandler(summary, "btnGetData_Click")
-                      summary.Close()
-                  End Sub)
-            Return True
-        End If
-        Dim pick As frmSelectTablesForData = TryCast(frm, frmSelectTablesForData)
-        If pick IsNot Nothing Then
-            Later(Sub()
-                      CallHandler(pick, "ShowData_Click")
-                      pick.Close()
-                  End Sub)
-            Return True
-        End If
-        Dim smr As frmShowMatchingRecords = TryCast(frm, frmShowMatchingRecords)
-        If smr IsNot Nothing Then
-            Later(Sub()
-                      PumpUntil(Function() smr.btnSaveToFile.Enabled AndAlso Not smr.TimerTrackData.Enabled)
-                      Dim strSmr As String = Path.Combine(Path.GetTempPath(), "ExportTests", "smr")
-                      Export(smr, "btnSaveToFile_Click", smr.TimerExport, "Excel", "")
-                      Export(smr, "btnSaveToFile_Click", smr.TimerExport, "XML", Path.Combine(strSmr, "Sets.xml"))
-                      Export(smr, "btnSaveToFile_Click", smr.TimerExport, "TabMany", Path.Combine(strSmr, "Sets.txt"))
-                      Export(smr, "btnSaveToFile_Click", smr.TimerExport, "Database", "")
-                      smr.Close()
-                  End Sub)
-            Return True
-        End If
+        If AnswerSearch(frm, DB,
+            Sub(summary)
+                CountRows(summary)
+                Dim strSummary As String = Path.Combine(Path.GetTempPath(), "ExportTests", "summary")
+                Export(summary, "btnSaveToFiles_Click", summary.TimerExport, "Excel", "")
+                Export(summary, "btnSaveToFiles_Click", summary.TimerExport, "XML", Path.Combine(strSummary, "Summary.xml"))
+                Export(summary, "btnSaveToFiles_Click", summary.TimerExport, "Tab", Path.Combine(strSummary, "Summary.txt"))
+                Export(summary, "btnSaveToFiles_Click", summary.TimerExport, "Fixed", Path.Combine(strSummary, "Fixed.txt"))
+                Export(summary, "btnSaveToFiles_Click", summary.TimerExport, "Database", "")
+            End Sub,
+            Sub(smr)
+                Dim strSmr As String = Path.Combine(Path.GetTempPath(), "ExportTests", "smr")
+                Export(smr, "btnSaveToFile_Click", smr.TimerExport, "Excel", "")
+                Export(smr, "btnSaveToFile_Click", smr.TimerExport, "XML", Path.Combine(strSmr, "Sets.xml"))
+                Export(smr, "btnSaveToFile_Click", smr.TimerExport, "TabMany", Path.Combine(strSmr, "Sets.txt"))
+                Export(smr, "btnSaveToFile_Click", smr.TimerExport, "Database", "")
+            End Sub) Then Return True
         Dim exp As frmExportResults = TryCast(frm, frmExportResults)
         If exp IsNot Nothing Then
             dlgExport = exp

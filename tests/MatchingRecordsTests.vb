@@ -14,7 +14,6 @@ Public Class MatchingRecordsTests
     <Fact>
     Public Sub GetDataShowsMarkedRowsCountsAndSchema()
         Const DB As String = "MatchingRecordsTestsData"
-        Dim def As FrmSearchDefinition = Nothing
         Dim shown As New List(Of String)
         Dim sizes As New List(Of Single)
 
@@ -28,73 +27,28 @@ Public Class MatchingRecordsTests
         Sql("IF OBJECT_ID(N'" & DB & ".dbo.Plain') IS NULL CREATE TABLE " & DB & ".dbo.Plain (PlainID int PRIMARY KEY, Body nvarchar(40))")
         UseRepository("MatchingRecordsTestsRepo")
 
-        OnUi(Sub()
-                 CallHandler(SQLLocator.My.MyProject.Forms.frmMain, "mnuNewSearch_Click")
-                 def = SQLLocator.My.MyProject.Forms.FrmSearchDefinition
-                 CallHandler(def, "btnEditDatabases_Click")
-                 def.rdoSearchText.Checked = True
-                 def.cboWordSearch.SelectedIndex = 0
-                 def.txtText.Text = "smith"
-                 def.chkCaseInsensitive.Checked = True
-                 CallHandler(def, "btnSearch_Click")
-                 def.Close()
-             End Sub,
-             Function(frm)
-                 Dim dbs As frmSelectDatabases = TryCast(frm, frmSelectDatabases)
-                 If dbs IsNot Nothing Then
-                     dbs.lstAvailable.ClearSelected()
-                     dbs.lstAvailable.SetSelected(dbs.lstAvailable.Items.IndexOf(DB), True)
-                     Click(dbs.btnAddSingle)
-                     Click(dbs.OK_Button)
-                     Return True
-                 End If
-                 Dim summary As frmSearchSummary = TryCast(frm, frmSearchSummary)
-                 If summary IsNot Nothing Then
-                     Later(Sub()
-                               PumpUntil(Function() summary.lblStatus.Text = "Status: Done." AndAlso Not summary.Timer4.Enabled)
-                               CallHandler(summary, "btnGetRowCounts_Click")
-                               PumpUntil(Function() Not (summary.Timer5.Enabled Or summary.Timer6.Enabled Or summary.TimerTrackCounts.Enabled))
-                               CallHandler(summary, "btnGetData_Click")
-                               summary.Close()
-                           End Sub)
-                     Return True
-                 End If
-                 Dim pick As frmSelectTablesForData = TryCast(frm, frmSelectTablesForData)
-                 If pick IsNot Nothing Then
-                     Later(Sub()
-                               pick.numTOP.Value = 2
-                               CallHandler(pick, "numTOP_LostFocus")
-                               CallHandler(pick, "ShowData_Click")
-                               pick.Close()
-                           End Sub)
-                     Return True
-                 End If
-                 Dim smr As frmShowMatchingRecords = TryCast(frm, frmShowMatchingRecords)
-                 If smr Is Nothing Then Return False
-                 Later(Sub()
-                           PumpUntil(Function() smr.chkShowColumnSchema.Enabled AndAlso Not smr.TimerTrackData.Enabled)
-                           smr.chkFoundInColumn.Checked = True
-                           smr.chkFoundInRow.Checked = True
-                           smr.chkShowColumnSchema.Checked = True
-                           PumpUntil(Function() Not smr.Timer5.Enabled)
-                           ' Each grid is followed by its label in the panel.
-                           Dim ctls As List(Of Control) = smr.Panel1.Controls.Cast(Of Control).ToList()
-                           For Each grid As DataGridView In ctls.OfType(Of DataGridView)().OrderBy(Function(g) ctls(ctls.IndexOf(g) + 1).Text)
-                               shown.Add(ctls(ctls.IndexOf(grid) + 1).Text)
-                               For Each row As DataGridViewRow In grid.Rows
-                                   shown.Add(String.Join("|", row.Cells.Cast(Of DataGridViewCell).Select(Function(c) If(c.Style.BackColor = Color.Yellow, "*", "") & c.Value)) & If(row.Visible, "", " (hidden)"))
-                               Next
-                           Next
-                           Dim first As DataGridView = ctls.OfType(Of DataGridView)().First()
-                           sizes.Add(first.Font.Size)
-                           CallHandler(smr, "btnZoomIn_Click")
-                           sizes.Add(first.Font.Size)
-                           CallHandler(smr, "btnZoomOut_Click")
-                           sizes.Add(first.Font.Size)
-                           smr.Close()
-                       End Sub)
-                 Return True
-             End Function)
+        OnUi(Sub() SearchText("smith"),
+             Function(frm) AnswerSearch(frm, DB, AddressOf CountRows, intTop:=2, onData:=
+                 Sub(smr)
+                     smr.chkFoundInColumn.Checked = True
+                     smr.chkFoundInRow.Checked = True
+                     smr.chkShowColumnSchema.Checked = True
+                     PumpUntil(Function() Not smr.Timer5.Enabled)
+                     ' Each grid is followed by its label in the panel.
+                     Dim ctls As List(Of Control) = smr.Panel1.Controls.Cast(Of Control).ToList()
+                     For Each grid As DataGridView In ctls.OfType(Of DataGridView)().OrderBy(Function(g) ctls(ctls.IndexOf(g) + 1).Text)
+                         shown.Add(ctls(ctls.IndexOf(grid) + 1).Text)
+                         For Each row As DataGridViewRow In grid.Rows
+                             shown.Add(String.Join("|", row.Cells.Cast(Of DataGridViewCell).Select(Function(c) If(c.Style.BackColor = Color.Yellow, "*", "") & c.Value)) & If(row.Visible, "", " (hidden)"))
+                         Next
+                     Next
+                     Dim first As DataGridView = ctls.OfType(Of DataGridView)().First()
+                     sizes.Add(first.Font.Size)
+                     CallHandler(smr, "btnZoomIn_Click")
+                     sizes.Add(first.Font.Size)
+                     CallHandler(smr, "btnZoomOut_Click")
+                     sizes.Add(first.Font.Size)
+                 End Sub))
 
         Assert.Equal(New String() {
             DB & ".dbo.Company  (2 rows found but only 2 are shown)",

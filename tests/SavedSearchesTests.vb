@@ -1,4 +1,3 @@
-Imports System.Drawing
 Imports System.Windows.Forms
 Imports Xunit
 
@@ -35,18 +34,7 @@ Public Class SavedSearchesTests
 
         For Each strSearch As String In {"A:jones", "B:nothing", "C:smith"}
             strPhase = "run" & strSearch.Substring(0, 1)
-            OnUi(Sub()
-                     CallHandler(SQLLocator.My.MyProject.Forms.frmMain, "mnuNewSearch_Click")
-                     Dim def As FrmSearchDefinition = SQLLocator.My.MyProject.Forms.FrmSearchDefinition
-                     CallHandler(def, "btnEditDatabases_Click")
-                     def.txtSearchName.Text = "Search " & strSearch.Substring(0, 1)
-                     def.rdoSearchText.Checked = True
-                     def.cboWordSearch.SelectedIndex = 0
-                     def.txtText.Text = strSearch.Substring(2)
-                     def.chkCaseInsensitive.Checked = True
-                     CallHandler(def, "btnSearch_Click")
-                     def.Close()
-                 End Sub, AddressOf Answer)
+            OnUi(Sub() SearchText(strSearch.Substring(2), "Search " & strSearch.Substring(0, 1)), AddressOf Answer)
         Next
         Sql("UPDATE " & DB & ".dbo.Person SET LastName = N'Changed' WHERE PersonID = 1; INSERT INTO " & DB & ".dbo.Plain VALUES (2, N'smith now')")
 
@@ -146,67 +134,22 @@ Public Class SavedSearchesTests
     Private Function Answer(ByVal frm As Form) As Boolean
         Dim lines As List(Of String) = Nothing
         If Not seen.TryGetValue(strPhase, lines) Then lines = New List(Of String) : seen(strPhase) = lines
-        Dim dbs As frmSelectDatabases = TryCast(frm, frmSelectDatabases)
-        If dbs IsNot Nothing Then
-            dbs.lstAvailable.ClearSelected()
-            dbs.lstAvailable.SetSelected(dbs.lstAvailable.Items.IndexOf(DB), True)
-            Click(dbs.btnAddSingle)
-            Click(dbs.OK_Button)
-            Return True
-        End If
-        Dim summary As frmSearchSummary = TryCast(frm, frmSearchSummary)
-        If summary IsNot Nothing Then
-            Later(Sub()
-                      PumpUntil(Function() summary.lblStatus.Text = "Status: Done." AndAlso Not summary.Timer4.Enabled)
-                      For Each r As DataGridViewRow In summary.grdFound.Rows : lines.Add("found: " & CStr(r.Cells(4).Value)) : Next
-                      For Each r As DataGridViewRow In summary.grdNotFound.Rows : lines.Add("not found: " & CStr(r.Cells(4).Value)) : Next
-                      If strPhase = "runC" OrElse strPhase = "archive" Then CallHandler(summary, "btnGetData_Click")
-                      summary.Close()
-                  End Sub)
-            Return True
-        End If
-        Dim pick As frmSelectTablesForData = TryCast(frm, frmSelectTablesForData)
-        If pick IsNot Nothing Then
-            Later(Sub()
-                      CallHandler(pick, "ShowData_Click")
-                      pick.Close()
-                  End Sub)
-            Return True
-        End If
-        Dim smr As frmShowMatchingRecords = TryCast(frm, frmShowMatchingRecords)
-        If smr IsNot Nothing Then
-            Later(Sub()
-                      PumpUntil(Function() smr.btnZoomIn.Enabled AndAlso Not smr.TimerTrackData.Enabled)
-                      For Each grid As DataGridView In smr.Panel1.Controls.OfType(Of DataGridView)()
-                          For Each row As DataGridViewRow In grid.Rows
-                              lines.Add(String.Join("|", row.Cells.Cast(Of DataGridViewCell).Skip(1).Select(Function(c) c.Value)))
-                          Next
-                      Next
-                      CallHandler(smr, "btnScriptSelect_Click")
-                      CallHandler(smr, "btnScriptUpdates_Click")
-                      CallHandler(smr, "btnScriptDeletes_Click")
-                      smr.Close()
-                  End Sub)
-            Return True
-        End If
-        Dim replace As frmSetReplaceWith = TryCast(frm, frmSetReplaceWith)
-        If replace IsNot Nothing Then
-            Later(Sub()
-                      If Not gboolInArchiveMode Then replace.txtReplaceText.Text = "Smyth"
-                      CallHandler(replace, "OK_Button_Click")
-                  End Sub)
-            Return True
-        End If
-        Dim scripted As frmScripted = TryCast(frm, frmScripted)
-        If scripted IsNot Nothing Then
-            Later(Sub()
-                      PumpUntil(Function() scripted.ToolStripStatus.Text = "Status: Done." AndAlso Not scripted.Timer3.Enabled)
-                      lines.AddRange(scripted.RichTextBox1.Text.Split(New String() {vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries))
-                      CallHandler(scripted, "btnClose_Click")
-                  End Sub)
-            Return True
-        End If
-        Return False
+        Return AnswerSearch(frm, DB,
+            Sub(summary)
+                For Each r As DataGridViewRow In summary.grdFound.Rows : lines.Add("found: " & CStr(r.Cells(4).Value)) : Next
+                For Each r As DataGridViewRow In summary.grdNotFound.Rows : lines.Add("not found: " & CStr(r.Cells(4).Value)) : Next
+            End Sub,
+            Sub(smr)
+                For Each grid As DataGridView In smr.Panel1.Controls.OfType(Of DataGridView)()
+                    For Each row As DataGridViewRow In grid.Rows
+                        lines.Add(String.Join("|", row.Cells.Cast(Of DataGridViewCell).Skip(1).Select(Function(c) c.Value)))
+                    Next
+                Next
+                CallHandler(smr, "btnScriptSelect_Click")
+                CallHandler(smr, "btnScriptUpdates_Click")
+                CallHandler(smr, "btnScriptDeletes_Click")
+            End Sub, strPhase = "runC" OrElse strPhase = "archive") OrElse
+            AnswerScripts(frm, Sub(scripted) lines.AddRange(scripted.RichTextBox1.Text.Split(New String() {vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries)))
     End Function
 
 End Class

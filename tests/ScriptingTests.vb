@@ -1,6 +1,5 @@
 Imports System.Data.SqlClient
 Imports System.IO
-Imports System.Windows.Forms
 Imports Xunit
 
 Public Class ScriptingTests
@@ -31,77 +30,20 @@ Public Class ScriptingTests
         File.Delete(strFile)
         UseRepository("ScriptingTestsRepo")
 
-        OnUi(Sub()
-                 CallHandler(SQLLocator.My.MyProject.Forms.frmMain, "mnuNewSearch_Click")
-                 Dim def As FrmSearchDefinition = SQLLocator.My.MyProject.Forms.FrmSearchDefinition
-                 CallHandler(def, "btnEditDatabases_Click")
-                 def.rdoSearchText.Checked = True
-                 def.cboWordSearch.SelectedIndex = 0
-                 def.txtText.Text = "smith"
-                 def.chkCaseInsensitive.Checked = True
-                 CallHandler(def, "btnSearch_Click")
-                 def.Close()
-             End Sub,
-             Function(frm)
-                 Dim dbs As frmSelectDatabases = TryCast(frm, frmSelectDatabases)
-                 If dbs IsNot Nothing Then
-                     dbs.lstAvailable.ClearSelected()
-                     dbs.lstAvailable.SetSelected(dbs.lstAvailable.Items.IndexOf(DB), True)
-                     Click(dbs.btnAddSingle)
-                     Click(dbs.OK_Button)
-                     Return True
-                 End If
-                 Dim summary As frmSearchSummary = TryCast(frm, frmSearchSummary)
-                 If summary IsNot Nothing Then
-                     Later(Sub()
-                               PumpUntil(Function() summary.lblStatus.Text = "Status: Done." AndAlso Not summary.Timer4.Enabled)
-                               CallHandler(summary, "btnGetData_Click")
-                               summary.Close()
-                           End Sub)
-                     Return True
-                 End If
-                 Dim pick As frmSelectTablesForData = TryCast(frm, frmSelectTablesForData)
-                 If pick IsNot Nothing Then
-                     Later(Sub()
-                               CallHandler(pick, "ShowData_Click")
-                               pick.Close()
-                           End Sub)
-                     Return True
-                 End If
-                 Dim smr As frmShowMatchingRecords = TryCast(frm, frmShowMatchingRecords)
-                 If smr IsNot Nothing Then
-                     Later(Sub()
-                               PumpUntil(Function() smr.btnScriptSelect.Enabled AndAlso Not smr.TimerTrackData.Enabled)
-                               CallHandler(smr, "btnScriptSelect_Click")
-                               CallHandler(smr, "btnScriptUpdates_Click")
-                               CallHandler(smr, "btnScriptDeletes_Click")
-                               smr.Close()
-                           End Sub)
-                     Return True
-                 End If
-                 Dim replace As frmSetReplaceWith = TryCast(frm, frmSetReplaceWith)
-                 If replace IsNot Nothing Then
-                     Later(Sub()
-                               replace.txtReplaceText.Text = "Smyth"
-                               CallHandler(replace, "OK_Button_Click")
-                           End Sub)
-                     Return True
-                 End If
-                 Dim scripted As frmScripted = TryCast(frm, frmScripted)
-                 If scripted IsNot Nothing Then
-                     Later(Sub()
-                               PumpUntil(Function() scripted.ToolStripStatus.Text = "Status: Done." AndAlso Not scripted.Timer3.Enabled)
-                               scripts(gstrScriptForm) = scripted.RichTextBox1.Text
-                               If gstrScriptForm = "SELECT" Then
-                                   CallHandler(scripted, "btnSave_Click")
-                                   strSaved = File.ReadAllText(strFile, System.Text.Encoding.Unicode)
-                               End If
-                               CallHandler(scripted, "btnClose_Click")
-                           End Sub)
-                     Return True
-                 End If
-                 Return FillFileDialog(frm, strFile)
-             End Function)
+        OnUi(Sub() SearchText("smith"),
+             Function(frm) AnswerSearch(frm, DB, onData:=
+                 Sub(smr)
+                     CallHandler(smr, "btnScriptSelect_Click")
+                     CallHandler(smr, "btnScriptUpdates_Click")
+                     CallHandler(smr, "btnScriptDeletes_Click")
+                 End Sub) OrElse AnswerScripts(frm,
+                 Sub(scripted)
+                     scripts(gstrScriptForm) = scripted.RichTextBox1.Text
+                     If gstrScriptForm = "SELECT" Then
+                         CallHandler(scripted, "btnSave_Click")
+                         strSaved = File.ReadAllText(strFile, System.Text.Encoding.Unicode)
+                     End If
+                 End Sub) OrElse FillFileDialog(frm, strFile))
 
         ' Each script names the table without a key and leaves it out; it switches to the database.
         For Each strType As String In New String() {"SELECT", "UPDATE", "DELETE"}

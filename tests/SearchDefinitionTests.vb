@@ -52,15 +52,7 @@ Public Class SearchDefinitionTests
                           def.Close()
                       End Sub,
                       Function(frm)
-                          Dim dbs As frmSelectDatabases = TryCast(frm, frmSelectDatabases)
-                          If dbs IsNot Nothing Then
-                              dbs.lstAvailable.ClearSelected()
-                              dbs.lstAvailable.SetSelected(dbs.lstAvailable.Items.IndexOf(SALES), True)
-                              dbs.lstAvailable.SetSelected(dbs.lstAvailable.Items.IndexOf(STAFF), True)
-                              Click(dbs.btnAddSingle)
-                              Click(dbs.OK_Button)
-                              Return True
-                          End If
+                          If ChooseDatabases(frm, SALES, STAFF) Then Return True
                           Dim tables As frmSelectTables = TryCast(frm, frmSelectTables)
                           If tables IsNot Nothing Then
                               tables.grdAvailable.ClearSelection()
@@ -145,14 +137,7 @@ Public Class SearchDefinitionTests
                           def.Close()
                       End Sub,
                       Function(frm)
-                          Dim dbs As frmSelectDatabases = TryCast(frm, frmSelectDatabases)
-                          If dbs IsNot Nothing Then
-                              dbs.lstAvailable.ClearSelected()
-                              dbs.lstAvailable.SetSelected(dbs.lstAvailable.Items.IndexOf(SALES), True)
-                              Click(dbs.btnAddSingle)
-                              Click(dbs.OK_Button)
-                              Return True
-                          End If
+                          If ChooseDatabases(frm, SALES) Then Return True
                           If frm.Text <> "Save Definitions" Then Return False
                           Click(FindButton(frm, "No"))
                           Return True

@@ -83,17 +83,8 @@ Public Class SearchRunTests
                  def.Close()
              End Sub,
              Function(frm)
-                 Dim dbs As frmSelectDatabases = TryCast(frm, frmSelectDatabases)
-                 If dbs IsNot Nothing Then
-                     CallHandler(dbs, "btnRemoveAll_Click")
-                     dbs.lstAvailable.ClearSelected()
-                     For Each strName As String In strDatabases
-                         dbs.lstAvailable.SetSelected(dbs.lstAvailable.Items.IndexOf(strName), True)
-                     Next
-                     Click(dbs.btnAddSingle)
-                     Click(dbs.OK_Button)
-                     Return True
-                 End If
+                 If TypeOf frm Is frmSelectDatabases Then CallHandler(frm, "btnRemoveAll_Click")
+                 If ChooseDatabases(frm, strDatabases) Then Return True
                  Dim summary As frmSearchSummary = TryCast(frm, frmSearchSummary)
                  If summary Is Nothing Then Return False
                  Later(Sub()
@@ -115,9 +106,7 @@ Public Class SearchRunTests
                                PumpUntil(Function() Not summary.lblStatus.Text.StartsWith("Status: Waiting"))
                                dateStarted = Now
                            End If
-                           PumpUntil(Function() summary.lblStatus.Text = "Status: Done." AndAlso Not summary.Timer4.Enabled)
-                           CallHandler(summary, "btnGetRowCounts_Click")
-                           PumpUntil(Function() Not (summary.Timer5.Enabled Or summary.Timer6.Enabled Or summary.TimerTrackCounts.Enabled))
+                           CountRows(summary)
                            runs.Add(Listed(summary.grdFound, 6) & " / " & Listed(summary.grdNotFound, 1))
                            summary.Close()
                        End Sub)

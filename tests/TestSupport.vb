@@ -9,8 +9,8 @@ Imports Xunit
 
 ''' <summary>
 ''' Helpers shared by the job tests: the stand-in's address and logins (set by .ci/run), a UI thread
-''' whose timer answers the dialogs as a user would, the forms' private handlers, and the login as a
-''' new user makes it behind the licence check.
+''' whose timer answers the dialogs as a user would, the forms' private handlers, the login as a
+''' new user makes it behind the licence check, and a text search with the dialogs it brings up.
 ''' </summary>
 Public Module TestSupport
 
@@ -179,6 +179,110 @@ Public Module TestSupport
         If frm.GetType().Name <> "DialogForm" Then Return False
         frm.Controls.OfType(Of ComboBox)().Last(Function(c) c.GetType() Is GetType(ComboBox)).Text = strPath
         Click(frm.Controls.OfType(Of Button)().First(Function(b) b.Text = "Save" OrElse b.Text = "Open"))
+        Return True
+    End Function
+
+    ''' <summary>Answers frmSelectDatabases as a user would: the named databases added, then OK. False for any other form.</summary>
+    Public Function ChooseDatabases(ByVal frm As Form, ByVal ParamArray strNames() As String) As Boolean
+        Dim dbs As frmSelectDatabases = TryCast(frm, frmSelectDatabases)
+        If dbs Is Nothing Then Return False
+        dbs.lstAvailable.ClearSelected()
+        For Each strName As String In strNames
+            dbs.lstAvailable.SetSelected(dbs.lstAvailable.Items.IndexOf(strName), True)
+        Next
+        Click(dbs.btnAddSingle)
+        Click(dbs.OK_Button)
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' File > New Search on the UI thread as a user makes it: the databases (frmSelectDatabases), the
+    ''' name when given, the exact wording strText, case-insensitive, then Search; the definition closes after the run.
+    ''' </summary>
+    Public Sub SearchText(ByVal strText As String, Optional ByVal strName As String = Nothing)
+        CallHandler(SQLLocator.My.MyProject.Forms.frmMain, "mnuNewSearch_Click")
+        Dim def As FrmSearchDefinition = SQLLocator.My.MyProject.Forms.FrmSearchDefinition
+        CallHandler(def, "btnEditDatabases_Click")
+        If strName IsNot Nothing Then def.txtSearchName.Text = strName
+        def.rdoSearchText.Checked = True
+        def.cboWordSearch.SelectedIndex = 0
+        def.txtText.Text = strText
+        def.chkCaseInsensitive.Checked = True
+        CallHandler(def, "btnSearch_Click")
+        def.Close()
+    End Sub
+
+    ''' <summary>Waits until the search summary is done, then Get Row Counts, and waits until the counts are in.</summary>
+    Public Sub CountRows(ByVal summary As frmSearchSummary)
+        PumpUntil(Function() summary.lblStatus.Text = "Status: Done." AndAlso Not summary.Timer4.Enabled)
+        CallHandler(summary, "btnGetRowCounts_Click")
+        PumpUntil(Function() Not (summary.Timer5.Enabled Or summary.Timer6.Enabled Or summary.TimerTrackCounts.Enabled))
+    End Sub
+
+    ''' <summary>
+    ''' Answers a search and its Get Data as a user would: strDatabase in frmSelectDatabases; once
+    ''' frmSearchSummary is done, onSummary (when given), then Get Data unless boolGetData is False;
+    ''' frmSelectTablesForData shows the data (TOP intTop when given); once frmShowMatchingRecords shows
+    ''' its rows, onData (when given). Each form then closes. False for any other form.
+    ''' </summary>
+    Public Function AnswerSearch(ByVal frm As Form, ByVal strDatabase As String, Optional ByVal onSummary As Action(Of frmSearchSummary) = Nothing,
+                                 Optional ByVal onData As Action(Of frmShowMatchingRecords) = Nothing, Optional ByVal boolGetData As Boolean = True,
+                                 Optional ByVal intTop As Integer = 0) As Boolean
+        If ChooseDatabases(frm, strDatabase) Then Return True
+        Dim summary As frmSearchSummary = TryCast(frm, frmSearchSummary)
+        If summary IsNot Nothing Then
+            Later(Sub()
+                      PumpUntil(Function() summary.lblStatus.Text = "Status: Done." AndAlso Not summary.Timer4.Enabled)
+                      If onSummary IsNot Nothing Then onSummary(summary)
+                      If boolGetData Then CallHandler(summary, "btnGetData_Click")
+                      summary.Close()
+                  End Sub)
+            Return True
+        End If
+        Dim pick As frmSelectTablesForData = TryCast(frm, frmSelectTablesForData)
+        If pick IsNot Nothing Then
+            Later(Sub()
+                      If intTop > 0 Then
+                          pick.numTOP.Value = intTop
+                          CallHandler(pick, "numTOP_LostFocus")
+                      End If
+                      CallHandler(pick, "ShowData_Click")
+                      pick.Close()
+                  End Sub)
+            Return True
+        End If
+        Dim smr As frmShowMatchingRecords = TryCast(frm, frmShowMatchingRecords)
+        If smr Is Nothing Then Return False
+        Later(Sub()
+                  ' Its buttons and check boxes are enabled together once the rows are in.
+                  PumpUntil(Function() smr.btnZoomIn.Enabled AndAlso Not smr.TimerTrackData.Enabled)
+                  If onData IsNot Nothing Then onData(smr)
+                  smr.Close()
+              End Sub)
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Answers the dialogs of frmShowMatchingRecords' scripts as a user would: frmSetReplaceWith gets
+    ''' "Smyth" (outside archive mode), then OK; once frmScripted is done, onScript, then Close. False
+    ''' for any other form.
+    ''' </summary>
+    Public Function AnswerScripts(ByVal frm As Form, ByVal onScript As Action(Of frmScripted)) As Boolean
+        Dim replace As frmSetReplaceWith = TryCast(frm, frmSetReplaceWith)
+        If replace IsNot Nothing Then
+            Later(Sub()
+                      If Not gboolInArchiveMode Then replace.txtReplaceText.Text = "Smyth"
+                      CallHandler(replace, "OK_Button_Click")
+                  End Sub)
+            Return True
+        End If
+        Dim scripted As frmScripted = TryCast(frm, frmScripted)
+        If scripted Is Nothing Then Return False
+        Later(Sub()
+                  PumpUntil(Function() scripted.ToolStripStatus.Text = "Status: Done." AndAlso Not scripted.Timer3.Enabled)
+                  onScript(scripted)
+                  CallHandler(scripted, "btnClose_Click")
+              End Sub)
         Return True
     End Function
 
