@@ -79,7 +79,7 @@ Partial Public Class frmShowMatchingRecords
                         ' The index prefix keeps sheet names distinct after the cut to 30
                         ' characters, since Excel rejects duplicate sheet names and names over 31
                         ' characters.
-                        xlapp.ActiveSheet.Name = Replace(Strings.Left(CStr(inti) & "_" & strDatabaseName(inti) & "_" & strOwnerName(inti) & "_" & strTableName(inti), 30), " ", "")
+                        xlapp.ActiveSheet.Name = Replace(Strings.Left(CStr(inti) & "_" & strDatabaseName(ObjectIndex(inti)) & "_" & strOwnerName(ObjectIndex(inti)) & "_" & strTableName(ObjectIndex(inti)), 30), " ", "")
 
                         ' Shown before loading so the user sees the placeholder text;
                         ' ScreenUpdating is then turned off while the array is built.
@@ -100,7 +100,7 @@ Partial Public Class frmShowMatchingRecords
                                 ' Columns shift left by one (grid column intj goes to array column
                                 ' intj - 1), so the last array column stays empty.
                                 ReDim Obj(DataGridView(inti).Rows.Count, DataGridView(inti).Columns.Count - 1)
-                                Obj(0, 0) = strDatabaseName(inti) & "." & strOwnerName(inti) & "." & strTableName(inti)
+                                Obj(0, 0) = strDatabaseName(ObjectIndex(inti)) & "." & strOwnerName(ObjectIndex(inti)) & "." & strTableName(ObjectIndex(inti))
                                 For intj = 1 To DataGridView(inti).Columns.Count - 1
                                     If IsDBNull(DataGridView(inti).Columns(intj).Name.ToString) = True Then
                                         Obj(1, intj - 1) = ""
@@ -156,8 +156,8 @@ Partial Public Class frmShowMatchingRecords
                     ' .xsd named after database, owner and table.
                     fi = My.Computer.FileSystem.GetFileInfo(CStr(gstrExportFileSpec))
                     For inti = 0 To intDataGridViewsHighestIndex
-                        strFilePath2 = Path.Combine(fi.Directory.ToString, strDatabaseName(inti) & "_" & strOwnerName(inti) & "_" & strTableName(inti) & ".xml")
-                        strFilePath = Path.Combine(fi.Directory.ToString, strDatabaseName(inti) & "_" & strOwnerName(inti) & "_" & strTableName(inti) & ".xsd")
+                        strFilePath2 = Path.Combine(fi.Directory.ToString, strDatabaseName(ObjectIndex(inti)) & "_" & strOwnerName(ObjectIndex(inti)) & "_" & strTableName(ObjectIndex(inti)) & ".xml")
+                        strFilePath = Path.Combine(fi.Directory.ToString, strDatabaseName(ObjectIndex(inti)) & "_" & strOwnerName(ObjectIndex(inti)) & "_" & strTableName(ObjectIndex(inti)) & ".xsd")
 
                         dt.Dispose()
                         ' A new table per grid, so columns from the previous grid do not carry
@@ -224,7 +224,7 @@ Partial Public Class frmShowMatchingRecords
                         ' the chosen extension. With a single file, the first table overwrites it
                         ' and later tables append.
                         If gboolExportOneFile = False Then
-                            strFilePath = Path.Combine(fi.Directory.ToString, strDatabaseName(inti) & "_" & strOwnerName(inti) & "_" & strTableName(inti) & fi.Extension)
+                            strFilePath = Path.Combine(fi.Directory.ToString, strDatabaseName(ObjectIndex(inti)) & "_" & strOwnerName(ObjectIndex(inti)) & "_" & strTableName(ObjectIndex(inti)) & fi.Extension)
                             sw = My.Computer.FileSystem.OpenTextFileWriter(strFilePath, False)
                         Else
                             strFilePath = CStr(gstrExportFileSpec)
@@ -431,6 +431,14 @@ Partial Public Class frmShowMatchingRecords
     ''' <summary>
     ''' Stops every timer on the form, including the export timer.
     ''' </summary>
+    ''' <summary>
+    ''' The position in the object arrays of grid inti's object. Grids are numbered in the order
+    ''' their tables finished, so the names are found through the object ID in the grid's Tag.
+    ''' </summary>
+    Private Function ObjectIndex(ByVal inti As Integer) As Integer
+        Return Array.IndexOf(strDBObjectID, DataGridView(inti).Tag)
+    End Function
+
     Private Sub TurnOffAllTimers()
         'turn off timers
         If Timer1.Enabled Then
