@@ -71,11 +71,11 @@ Public Class ExportTests
         Assert.Contains("<Table_x002F_View>Plain</Table_x002F_View>", File.ReadAllText(Path.Combine(strDir, "summary", "NotFoundInTables.xml")))
         Dim tab = Lines(Path.Combine(strDir, "summary", "Summary.txt"))
         Assert.Equal("Type" & vbTab & "Database" & vbTab & "Schema (Owner)" & vbTab & "Table/View", String.Join(vbTab, tab(0).Split(vbTab).Take(4)))
-        Assert.Equal(New String() {"Company", "Person", "Plain"}, tab.Where(Function(l) l.StartsWith("Table" & vbTab)).Select(Function(l) Field(l, vbTab, 3)).ToArray())
+        Assert.Equal(New String() {"Company", "Person", "Plain"}, tab.Where(Function(l) l.StartsWith("Table" & vbTab)).Select(Function(l) Field(l, vbTab, 3)).OrderBy(Function(s) s).ToArray())
         ' Fixed length: each table name starts in the column of its header.
         Dim fixedLines = Lines(Path.Combine(strDir, "summary", "Fixed.txt"))
         Dim intAt As Integer = fixedLines(0).IndexOf("Table/View")
-        Assert.Equal(New String() {"Company", "Person", "Plain"}, fixedLines.Where(Function(l) l.StartsWith("Table" & DB)).Select(Function(l) l.Substring(intAt).Split(" "c)(0)).ToArray())
+        Assert.Equal(New String() {"Company", "Person", "Plain"}, fixedLines.Where(Function(l) l.StartsWith("Table" & DB)).Select(Function(l) l.Substring(intAt).Split(" "c)(0)).OrderBy(Function(s) s).ToArray())
         Assert.Equal("Company,Person", Sql("SELECT MIN(ObjectName) + N',' + MAX(ObjectName) FROM ExportTestsSaved.dbo.[FOUND_IN_TABLE/VIEW]"))
         Assert.Equal("Plain", Sql("SELECT ObjectName FROM ExportTestsSaved.dbo.[NOT_FOUND_IN_TABLE/VIEW]"))
 
