@@ -108,7 +108,7 @@ Public Class TempdbRepositoryTests
 
     ''' <summary>Starts the SQL Server stand-in built beside the tests, and waits for its port.</summary>
     Private Function StartStandIn(ByVal intPort As Integer, ByVal strData As String) As Process
-        Dim strDll As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory,
+        Dim strDll As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(TempdbRepositoryTests).Assembly.Location),
             "../../../../stubs/SqlServer/bin/Release/net10.0/SqlServerStandIn.dll"))
         Dim standIn As Process = Process.Start(New ProcessStartInfo("dotnet",
             """" & strDll & """ " & intPort & " """ & strData & """ """ & Login & ":" & Password & """") With {.UseShellExecute = False})
