@@ -535,10 +535,7 @@ Module modGlobal
     ''' and gstrValidateNoiseWords ("1" or "0").
     ''' </summary>
     Public Sub gGetNoiseWords()
-        Dim strQuery As String
-        If gstrRepositoryDatabaseName = "tempdb" Then strQuery = My.Resources.NoiseWordSetupTempdb Else strQuery = My.Resources.NoiseWordSetup
-        strQuery = Replace(Replace(strQuery, "<<QUERYTYPE>>", "N'GetNoiseWords'"), "<<NOISEWORD>>", "NULL")
-        gstrNoiseWords = ReadRepositoryColumn(strQuery)
+        gstrNoiseWords = ReadWordList(My.Resources.NoiseWordSetup, My.Resources.NoiseWordSetupTempdb, "<<NOISEWORD>>", "N'GetNoiseWords'")
         gstrValidateNoiseWords = ReadRepositorySwitch("N'GetValidateNoiseWords'")
     End Sub
 
@@ -547,12 +544,18 @@ Module modGlobal
     ''' and gstrValidateWordEndings ("1" or "0").
     ''' </summary>
     Public Sub gGetWordEndings()
-        Dim strQuery As String
-        If gstrRepositoryDatabaseName = "tempdb" Then strQuery = My.Resources.WordEndingSetupTempdb Else strQuery = My.Resources.WordEndingSetup
-        strQuery = Replace(Replace(strQuery, "<<QUERYTYPE>>", "N'GetWordEndings'"), "<<ENDING>>", "NULL")
-        gstrWordEndings = ReadRepositoryColumn(strQuery)
+        gstrWordEndings = ReadWordList(My.Resources.WordEndingSetup, My.Resources.WordEndingSetupTempdb, "<<ENDING>>", "N'GetWordEndings'")
         gstrValidateWordEndings = ReadRepositorySwitch("N'GetValidateWordEndings'")
     End Sub
+
+    ''' <summary>
+    ''' The words that a setup script's Get query type lists, run with the script's tempdb twin when
+    ''' the repository is tempdb.
+    ''' </summary>
+    Private Function ReadWordList(ByVal strScript As String, ByVal strScriptTempdb As String, ByVal strWordPlaceholder As String, ByVal strQueryType As String) As String()
+        If gstrRepositoryDatabaseName = "tempdb" Then strScript = strScriptTempdb
+        Return ReadRepositoryColumn(Replace(Replace(strScript, "<<QUERYTYPE>>", strQueryType), strWordPlaceholder, "NULL"))
+    End Function
 
     ''' <summary>
     ''' Column 0 of every row of a repository query, as text; none when the query fails (the
