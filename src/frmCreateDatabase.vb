@@ -1,7 +1,7 @@
 Public Class frmCreateDatabase
     ''' <summary>
-    ''' FormClosing cancels the next close while this is set and then clears it, so each set blocks
-    ''' exactly one close.
+    ''' Set when an entry is refused and cleared at each OK click; FormClosing cancels the next
+    ''' close while this is set and then clears it, so each set blocks exactly one close.
     ''' </summary>
     Dim boolDonotClose As Boolean
     ''' <summary>
@@ -11,6 +11,7 @@ Public Class frmCreateDatabase
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
         Try
+            Me.boolDonotClose = False
 
             If txtNewDBName.Text = "" Then
                 txtNewDBName.Focus()

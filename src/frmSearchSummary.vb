@@ -1949,7 +1949,7 @@ Public Class frmSearchSummary
                             For intColumnCount = 1 To dgSourceDataGrid.Columns.Count - 1
                                 If IsDBNull(dgSourceDataGrid.Rows(intRowCount).Cells(intColumnCount).Value) Then
                                     drRow(intColumnCount - 1) = ""
-                                ElseIf dgSourceDataGrid.Rows(intRowCount).Cells(intColumnCount).Value = Nothing Then
+                                ElseIf dgSourceDataGrid.Rows(intRowCount).Cells(intColumnCount).Value Is Nothing Then
                                     drRow(intColumnCount - 1) = ""
                                 Else
                                     drRow(intColumnCount - 1) = dgSourceDataGrid.Rows(intRowCount).Cells(intColumnCount).Value.ToString
@@ -2010,7 +2010,7 @@ Public Class frmSearchSummary
                                 For intColumnCount = 1 To dgSourceDataGrid.Columns.Count - 1
                                     If IsDBNull(dgSourceDataGrid.Rows(intRowCount).Cells(intColumnCount).Value) Then
 
-                                    ElseIf dgSourceDataGrid.Rows(intRowCount).Cells(intColumnCount).Value = Nothing Then
+                                    ElseIf dgSourceDataGrid.Rows(intRowCount).Cells(intColumnCount).Value Is Nothing Then
 
                                     Else
                                         If arrFieldWidth(intColumnCount) < Len(dgSourceDataGrid.Rows(intRowCount).Cells(intColumnCount).Value.ToString) Then
@@ -2108,7 +2108,7 @@ Public Class frmSearchSummary
 
                                 If IsDBNull(dgSourceDataGrid.Rows(intRowCount).Cells(intColumnCount).Value) Then
                                     strValue = ""
-                                ElseIf dgSourceDataGrid.Rows(intRowCount).Cells(intColumnCount).Value = Nothing Then
+                                ElseIf dgSourceDataGrid.Rows(intRowCount).Cells(intColumnCount).Value Is Nothing Then
                                     strValue = ""
                                 Else
                                     strValue = dgSourceDataGrid.Rows(intRowCount).Cells(intColumnCount).Value.ToString

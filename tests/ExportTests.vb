@@ -8,11 +8,14 @@ Public Class ExportTests
     Private strFormat As String = ""
     Private strPath As String = ""
     Private dlgExport As frmExportResults
+    Private dlgCreate As frmCreateDatabase
+    Private boolCreateOpen As Boolean = True
 
     ''' <summary>
     ''' Issue 10, as a new user behind the licence check, after a search for smith that found two of
     ''' three tables: Save Summaries As... to Excel (sheets Found and NotFound), XML, a tab-delimited
-    ''' file and a fixed-length file, and to tables of a database made from the dialog; Save Data
+    ''' file and a fixed-length file (an empty table's row count written as 0), and to tables of a
+    ''' database made from the dialog after a refused name, which then closes at once; Save Data
     ''' Sets As... of the matching rows to Excel, XML, separate tab-delimited files and a database;
     ''' Browse Database's Save Data As... to Excel and a delimited file; the settings chosen last are
     ''' kept and the dialog opens with them.
@@ -34,6 +37,7 @@ Public Class ExportTests
         Sql("INSERT INTO " & DB & ".dbo.Company VALUES (7, N'Smith & Co')")
         Sql("CREATE TABLE " & DB & ".dbo.Plain (PlainID int PRIMARY KEY, Body nvarchar(30))")
         Sql("INSERT INTO " & DB & ".dbo.Plain VALUES (1, N'nothing')")
+        Sql("CREATE TABLE " & DB & ".dbo.Bare (BareID int PRIMARY KEY, Body nvarchar(30))")
         UseRepository("ExportTestsRepo")
 
         OnUi(Sub()
@@ -65,19 +69,23 @@ Public Class ExportTests
         ' The summary: Excel sheets, XML, tab-delimited and fixed-length files, database tables.
         Assert.Equal(New String() {"ObjectID", "Type", "Database", "Schema (Owner)", "Table/View", "Total Rows In Table", "Rows Found"}, Cells(Path.Combine(strExcel, "Found.tsv"), 0).Take(7).ToArray())
         Assert.Equal(New String() {"Table|Company", "Table|Person"}, Lines(Path.Combine(strExcel, "Found.tsv")).Skip(1).Select(Function(l) Field(l, vbTab, 1) & "|" & Field(l, vbTab, 4)).OrderBy(Function(s) s).ToArray())
-        Assert.Equal("Plain", Field(Lines(Path.Combine(strExcel, "NotFound.tsv"))(1), vbTab, 4))
+        Assert.Equal(New String() {"Bare", "Plain"}, Lines(Path.Combine(strExcel, "NotFound.tsv")).Skip(1).Select(Function(l) Field(l, vbTab, 4)).OrderBy(Function(s) s).ToArray())
         Assert.Contains("<Table_x002F_View>Person</Table_x002F_View>", File.ReadAllText(Path.Combine(strDir, "summary", "FoundInTables.xml")))
         Assert.True(File.Exists(Path.Combine(strDir, "summary", "FoundInTables.xsd")))
-        Assert.Contains("<Table_x002F_View>Plain</Table_x002F_View>", File.ReadAllText(Path.Combine(strDir, "summary", "NotFoundInTables.xml")))
+        Dim strNotFound As String = File.ReadAllText(Path.Combine(strDir, "summary", "NotFoundInTables.xml")).Replace(vbCr, "")
+        Assert.Contains("<Table_x002F_View>Plain</Table_x002F_View>", strNotFound)
+        Assert.Contains("<Table_x002F_View>Bare</Table_x002F_View>" & vbLf & "    <Total_x0020_Rows_x0020_In_x0020_Table>0</Total_x0020_Rows_x0020_In_x0020_Table>", strNotFound)
         Dim tab = Lines(Path.Combine(strDir, "summary", "Summary.txt"))
-        Assert.Equal("Type" & vbTab & "Database" & vbTab & "Schema (Owner)" & vbTab & "Table/View", String.Join(vbTab, tab(0).Split(vbTab).Take(4)))
-        Assert.Equal(New String() {"Company", "Person", "Plain"}, tab.Where(Function(l) l.StartsWith("Table" & vbTab)).Select(Function(l) Field(l, vbTab, 3)).OrderBy(Function(s) s).ToArray())
-        ' Fixed length: each table name starts in the column of its header.
+        Assert.Equal("Type" & vbTab & "Database" & vbTab & "Schema (Owner)" & vbTab & "Table/View" & vbTab & "Total Rows In Table", String.Join(vbTab, tab(0).Split(vbTab).Take(5)))
+        Assert.Equal(New String() {"Bare|0", "Company|1", "Person|3", "Plain|1"}, tab.Where(Function(l) l.StartsWith("Table" & vbTab)).Select(Function(l) Field(l, vbTab, 3) & "|" & Field(l, vbTab, 4)).OrderBy(Function(s) s).ToArray())
+        ' Fixed length: each table name and row count starts in the column of its header.
         Dim fixedLines = Lines(Path.Combine(strDir, "summary", "Fixed.txt"))
         Dim intAt As Integer = fixedLines(0).IndexOf("Table/View")
-        Assert.Equal(New String() {"Company", "Person", "Plain"}, fixedLines.Where(Function(l) l.StartsWith("Table" & DB)).Select(Function(l) l.Substring(intAt).Split(" "c)(0)).OrderBy(Function(s) s).ToArray())
+        Dim intRowsAt As Integer = fixedLines(0).IndexOf("Total Rows In Table")
+        Assert.Equal(New String() {"Bare|0", "Company|1", "Person|3", "Plain|1"}, fixedLines.Where(Function(l) l.StartsWith("Table" & DB)).Select(Function(l) l.Substring(intAt).Split(" "c)(0) & "|" & l.Substring(intRowsAt).Split(" "c)(0)).OrderBy(Function(s) s).ToArray())
+        Assert.False(boolCreateOpen, "the Create Database dialog stayed open")
         Assert.Equal("Company,Person", Sql("SELECT MIN(ObjectName) + N',' + MAX(ObjectName) FROM ExportTestsSaved.dbo.[FOUND_IN_TABLE/VIEW]"))
-        Assert.Equal("Plain", Sql("SELECT ObjectName FROM ExportTestsSaved.dbo.[NOT_FOUND_IN_TABLE/VIEW]"))
+        Assert.Equal("Bare,Plain", Sql("SELECT MIN(ObjectName) + N',' + MAX(ObjectName) FROM ExportTestsSaved.dbo.[NOT_FOUND_IN_TABLE/VIEW]"))
 
         ' The data sets: a sheet, XML and a text file per table, and a table per table in the database.
         Dim sheets = Directory.GetFiles(strExcel, "*_" & DB & "_dbo_*.tsv").Select(Function(f) Path.GetFileName(f)).OrderBy(Function(s) s.Substring(2)).ToArray()
@@ -157,13 +165,24 @@ Public Class ExportTests
             End If
             Return True
         End If
+        ' New database: a name beginning with a digit is refused first, then the good one is made.
         Dim create As frmCreateDatabase = TryCast(frm, frmCreateDatabase)
         If create IsNot Nothing Then
-            create.txtNewDBName.Text = "ExportTestsSaved"
+            dlgCreate = create
+            create.txtNewDBName.Text = "9ExportTestsSaved"
             Click(create.OK_Button)
+            Return True
+        End If
+        If frm.Text = "Invalid database name" Then
+            Click(FindButton(frm, "OK"))
             Later(Sub()
-                      dlgExport.cboDatabase.SelectedItem = "ExportTestsSaved"
-                      Click(dlgExport.btnExport)
+                      dlgCreate.txtNewDBName.Text = "ExportTestsSaved"
+                      Click(dlgCreate.OK_Button)
+                      Later(Sub()
+                                boolCreateOpen = dlgCreate.Visible
+                                dlgExport.cboDatabase.SelectedItem = "ExportTestsSaved"
+                                Click(dlgExport.btnExport)
+                            End Sub)
                   End Sub)
             Return True
         End If
