@@ -467,19 +467,18 @@ Module modGlobal
     ''' objects are missing or old.
     ''' </summary>
     Public Function gTestRepositoryDatabaseConnection(ByVal boolValidate As Boolean) As Boolean
-        ' Opens the repository connection; with boolValidate the stored RepositoryVersion must
-        ' also equal gstrBackendVersion. Every failure is quiet: the callers create the
-        ' repository or show their own message.
+        ' Opens the repository connection; the repository objects must be there, and with
+        ' boolValidate the stored RepositoryVersion must also equal gstrBackendVersion. Every
+        ' failure is quiet: the callers create the repository or show their own message.
         Dim cmd As SqlCommand
         gboolConnectedToRepositoryDatabase = False
         If gstrRepositoryDatabaseName = "" Then Return True
         Try
             OpenConnection(SqlQueryType.Action, gconnRepository)
-            If boolValidate Then
-                cmd = New SqlCommand("IF OBJECT_ID(N'SQLLocator.RepositorySetting') IS NOT NULL " & _
-                    "SELECT SettingValue FROM SQLLocator.RepositorySetting WHERE SettingName = N'RepositoryVersion'", gconnRepository)
-                If cmd.ExecuteScalar() & "" <> gstrBackendVersion Then Return True
-            End If
+            cmd = New SqlCommand("IF OBJECT_ID(N'SQLLocator.RepositorySetting') IS NOT NULL " & _
+                "SELECT SettingValue FROM SQLLocator.RepositorySetting WHERE SettingName = N'RepositoryVersion'", gconnRepository)
+            Dim strVersion As String = cmd.ExecuteScalar() & ""
+            If strVersion = "" OrElse (boolValidate AndAlso strVersion <> gstrBackendVersion) Then Return True
             gboolConnectedToRepositoryDatabase = True
             Return False
         Catch ex As Exception

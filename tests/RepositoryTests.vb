@@ -7,7 +7,8 @@ Public Class RepositoryTests
     ''' Database creates a new database as repository (tables, default rows, status strip, New
     ''' Search); opened again it offers that repository; a database holding user tables is confirmed
     ''' before use, and declining it, an empty one is set up instead; Unmark Repository removes the
-    ''' first one's repository objects.
+    ''' first one's repository objects; unmarking the one in use leaves the program without a
+    ''' repository, quietly, and New Search then asks for one.
     ''' </summary>
     <Fact>
     Public Sub CreateChangeAndUnmarkRepository()
@@ -80,27 +81,7 @@ Public Class RepositoryTests
         Assert.Equal(0, Sql("SELECT COUNT(*) FROM RepositoryTestsUsed.sys.schemas WHERE name = N'SQLLocator'"))
 
         ' Unmark Repository on the first one.
-        titles = OnUi(Sub() CallHandler(main, "mnuConnectRepository_Click"),
-                      Function(frm)
-                          If TypeOf frm Is frmSetupRepositoryDb Then setup = frm : Click(setup.btnUnmarkRepositories) : Return True
-                          Dim cleanout As frmSelectRepositoryToCleanout = TryCast(frm, frmSelectRepositoryToCleanout)
-                          If cleanout IsNot Nothing Then
-                              cleanout.lstAvailable.ClearSelected()
-                              cleanout.lstAvailable.SelectedItem = strNew
-                              Click(cleanout.btnAddSingle)
-                              Click(cleanout.btnRemoveRepository)
-                              Return True
-                          End If
-                          If frm.Text = "Successfully Unmarked" Then
-                              Click(FindButton(frm, "OK"))
-                              Later(Sub()
-                                        Click(SQLLocator.My.MyProject.Forms.frmSelectRepositoryToCleanout.btnClose)
-                                        Later(Sub() Click(setup.Cancel_Button))
-                                    End Sub)
-                              Return True
-                          End If
-                          Return False
-                      End Function)
+        titles = OnUi(Sub() CallHandler(main, "mnuConnectRepository_Click"), Function(frm) AnswerUnmark(frm, strNew))
         Assert.Contains("Successfully Unmarked", titles)
         Assert.Empty(titles.Intersect({"SQLLocator", "Query Error"}))
         Assert.Equal(0, Sql("SELECT COUNT(*) FROM [" & strNew & "].sys.objects o JOIN [" & strNew & "].sys.schemas s ON s.schema_id = o.schema_id WHERE s.name = N'SQLLocator'"))
@@ -108,6 +89,54 @@ Public Class RepositoryTests
         Assert.Equal("0", gstr_DB_Repository(Array.IndexOf(gstr_DB_DatabaseName, strNew)))
         Assert.Equal("1", gstr_DB_Repository(Array.IndexOf(gstr_DB_DatabaseName, "RepositoryTestsEmpty")))
         Assert.Equal("RepositoryTestsEmpty", gstrRepositoryDatabaseName)
+        Assert.True(gboolConnectedToRepositoryDatabase)
+
+        ' Unmark Repository on the one in use, then New Search.
+        titles = OnUi(Sub()
+                          main = SQLLocator.My.MyProject.Forms.frmMain
+                          CallHandler(main, "mnuConnectRepository_Click")
+                          strLabel = main.lblRepositoryDatabase.Text
+                          boolNewSearch = main.mnuNewSearch.Enabled Or main.mnuSavedSearches.Enabled Or main.mnuOptions.Enabled Or main.mnuSearchSuggestions.Enabled
+                      End Sub,
+                      Function(frm) AnswerUnmark(frm, "RepositoryTestsEmpty"))
+        Assert.Contains("Successfully Unmarked", titles)
+        Assert.Empty(titles.Intersect({"SQLLocator", "Query Error"}))
+        Assert.Equal(0, Sql("SELECT COUNT(*) FROM RepositoryTestsEmpty.sys.schemas WHERE name = N'SQLLocator'"))
+        Assert.Equal("Repository Database: ", strLabel)
+        Assert.False(boolNewSearch, "repository menus enabled")
+        Assert.Equal("", gstrRepositoryDatabaseName)
+        Assert.False(gboolConnectedToRepositoryDatabase)
+        titles = OnUi(Sub() CallHandler(main, "mnuNewSearch_Click"),
+                      Function(frm)
+                          If TypeOf frm Is frmSetupRepositoryDb Then Click(CType(frm, frmSetupRepositoryDb).Cancel_Button) : Return True
+                          Return False
+                      End Function)
+        Assert.Equal(New String() {"Unable to connect to repository database", "Connect to Repository Database"}, titles.ToArray())
     End Sub
+
+    ''' <summary>
+    ''' Answers Unmark Repositories as a user would: in the repository dialog the named database is
+    ''' unmarked, then the list and the dialog are closed. False for any other form.
+    ''' </summary>
+    Private Function AnswerUnmark(ByVal frm As System.Windows.Forms.Form, ByVal strDatabase As String) As Boolean
+        If TypeOf frm Is frmSetupRepositoryDb Then Click(CType(frm, frmSetupRepositoryDb).btnUnmarkRepositories) : Return True
+        Dim cleanout As frmSelectRepositoryToCleanout = TryCast(frm, frmSelectRepositoryToCleanout)
+        If cleanout IsNot Nothing Then
+            cleanout.lstAvailable.ClearSelected()
+            cleanout.lstAvailable.SelectedItem = strDatabase
+            Click(cleanout.btnAddSingle)
+            Click(cleanout.btnRemoveRepository)
+            Return True
+        End If
+        If frm.Text = "Successfully Unmarked" Then
+            Click(FindButton(frm, "OK"))
+            Later(Sub()
+                      Click(SQLLocator.My.MyProject.Forms.frmSelectRepositoryToCleanout.btnClose)
+                      Later(Sub() Click(SQLLocator.My.MyProject.Forms.frmSetupRepositoryDb.Cancel_Button))
+                  End Sub)
+            Return True
+        End If
+        Return False
+    End Function
 
 End Class
