@@ -565,7 +565,7 @@ Public Class frmScripted
                                 ElseIf frmSetReplaceWith.NumReplaceNumber.Visible = True Then
                                     tmpReplaceValue = CStr(frmSetReplaceWith.NumReplaceNumber.Value)
                                 ElseIf frmSetReplaceWith.txtReplaceText.Visible = True Then
-                                    tmpReplaceValue = frmSetReplaceWith.txtReplaceText.Text
+                                    tmpReplaceValue = Replace(frmSetReplaceWith.txtReplaceText.Text, "'", "''")
                                 End If
 
                                 Do While dtrScripted.Read()
@@ -749,7 +749,7 @@ Public Class frmScripted
             OpenFileDialog1.Filter = "All files (*.*)|*.*"
             OpenFileDialog1.FilterIndex = 1
             If OpenFileDialog1.ShowDialog() = DialogResult.OK Then
-                RichTextBox1.LoadFile(OpenFileDialog1.FileName, RichTextBoxStreamType.UnicodePlainText)
+                RichTextBox1.Text = System.IO.File.ReadAllText(OpenFileDialog1.FileName, System.Text.Encoding.Unicode)
                 HighlightText()
             End If
         Catch ex As Exception

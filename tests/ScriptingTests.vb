@@ -8,7 +8,7 @@ Public Class ScriptingTests
     ''' Issue 9, as a new user behind the licence check, after Get Data showed rows holding smith in
     ''' three tables (one keyed by a text and a date, one without a primary key): Script Search
     ''' Results gives SELECTs that return exactly those rows by key; Save Script to File writes the
-    ''' text shown; Replace With New Value "Smyth" gives
+    ''' text shown and Load Script from File shows it again; Replace With New Value "O'Smyth" gives
     ''' UPDATEs that, run by hand, change exactly those cells; Script Data Deletions gives DELETEs of
     ''' exactly those rows; the table without a primary key is left out of each script.
     ''' </summary>
@@ -17,7 +17,7 @@ Public Class ScriptingTests
         Const DB As String = "ScriptingTestsData"
         Dim strFile As String = Path.Combine(Path.GetTempPath(), "ScriptingTests.sql")
         Dim scripts As New Dictionary(Of String, String)
-        Dim strSaved As String = ""
+        Dim strSaved As String = "", strLoaded As String = ""
 
         Sql("IF DB_ID(N'" & DB & "') IS NOT NULL DROP DATABASE " & DB)
         Sql("CREATE DATABASE " & DB)
@@ -42,8 +42,11 @@ Public Class ScriptingTests
                      If gstrScriptForm = "SELECT" Then
                          CallHandler(scripted, "btnSave_Click")
                          strSaved = File.ReadAllText(strFile, System.Text.Encoding.Unicode)
+                         scripted.RichTextBox1.Text = ""
+                         CallHandler(scripted, "btnLoad_Click")
+                         strLoaded = scripted.RichTextBox1.Text
                      End If
-                 End Sub) OrElse FillFileDialog(frm, strFile))
+                 End Sub, "O'Smyth") OrElse FillFileDialog(frm, strFile))
 
         ' Each script names the table without a key and leaves it out; it switches to the database.
         For Each strType As String In New String() {"SELECT", "UPDATE", "DELETE"}
@@ -51,14 +54,14 @@ Public Class ScriptingTests
             Assert.Contains("-- [" & DB & "].[dbo].[Remark] has no primary key or unique index and is left out.", scripts(strType))
             Assert.Contains("USE [" & DB & "]", scripts(strType))
         Next
-        ' Mono's RichTextBox saves its lines with LF alone; its LoadFile of UTF-16 text reads the bytes as
-        ' 8-bit characters and drops line breaks, so Load Script from File is not tried here.
+        ' Mono's RichTextBox saves its lines with LF alone.
         Assert.Equal(scripts("SELECT").Replace(vbCr, ""), strSaved)
+        Assert.Equal(strSaved.Split(vbLf), strLoaded.Replace(vbCr, "").Split(vbLf))
 
         Assert.Equal(New String() {"1|Ann Smith|x", "2|Bob|smith's pal", "O'K|2020-01-02 10:30|smith"}, Rows(scripts("SELECT")))
-        Assert.Contains("N'Smyth'", scripts("UPDATE"))
+        Assert.Contains("N'O''Smyth'", scripts("UPDATE"))
         Rows(scripts("UPDATE"))
-        Assert.Equal(New String() {"1|Ann Smyth|x", "2|Bob|Smyth's pal", "3|Cy|none", "B|2020-01-03 00:00|Jones", "O'K|2020-01-02 10:30|Smyth", "other", "smith called"},
+        Assert.Equal(New String() {"1|Ann O'Smyth|x", "2|Bob|O'Smyth's pal", "3|Cy|none", "B|2020-01-03 00:00|Jones", "O'K|2020-01-02 10:30|O'Smyth", "other", "smith called"},
                      Rows("SELECT * FROM " & DB & ".dbo.Customer ORDER BY CustomerID; SELECT * FROM " & DB & ".dbo.Visit ORDER BY Code; SELECT * FROM " & DB & ".dbo.Remark ORDER BY Body"))
         Rows(scripts("DELETE"))
         Assert.Equal(New String() {"3|Cy|none", "B|2020-01-03 00:00|Jones", "other", "smith called"},

@@ -264,14 +264,14 @@ Public Module TestSupport
 
     ''' <summary>
     ''' Answers the dialogs of frmShowMatchingRecords' scripts as a user would: frmSetReplaceWith gets
-    ''' "Smyth" (outside archive mode), then OK; once frmScripted is done, onScript, then Close. False
-    ''' for any other form.
+    ''' strNewValue (outside archive mode), then OK; once frmScripted is done, onScript, then Close.
+    ''' False for any other form.
     ''' </summary>
-    Public Function AnswerScripts(ByVal frm As Form, ByVal onScript As Action(Of frmScripted)) As Boolean
+    Public Function AnswerScripts(ByVal frm As Form, ByVal onScript As Action(Of frmScripted), Optional ByVal strNewValue As String = "Smyth") As Boolean
         Dim replace As frmSetReplaceWith = TryCast(frm, frmSetReplaceWith)
         If replace IsNot Nothing Then
             Later(Sub()
-                      If Not gboolInArchiveMode Then replace.txtReplaceText.Text = "Smyth"
+                      If Not gboolInArchiveMode Then replace.txtReplaceText.Text = strNewValue
                       CallHandler(replace, "OK_Button_Click")
                   End Sub)
             Return True
