@@ -25,6 +25,10 @@ Public Class frmAddSpecialText
         'Store the size of the window so that it remains the same... unless it is maximized
         If Me.WindowState = FormWindowState.Maximized Then
             gboolPreviousWindowMaximized = True
+        ElseIf Me.WindowState = FormWindowState.Minimized Then
+            gboolPreviousWindowMaximized = False
+            glngPreviousWindowHeight = Me.RestoreBounds.Height
+            glngPreviousWindowWidth = Me.RestoreBounds.Width
         Else
             gboolPreviousWindowMaximized = False
             glngPreviousWindowHeight = Me.Height
@@ -243,7 +247,7 @@ Public Class frmAddSpecialText
             ' Each zoom out shrinks the font by 2 points. A step that would leave 1 point or less
             ' is skipped, so 3 points stays 3.
             If decFontSize > 1 Then
-                grdUnicodeMap.Font = New Font(grdUnicodeMap.Name, decFontSize, FontStyle.Regular)
+                grdUnicodeMap.Font = New Font(grdUnicodeMap.Font.FontFamily, decFontSize, FontStyle.Regular)
                 grdUnicodeMap.AutoResizeColumns(DataGridViewAutoSizeColumnsMode.DisplayedCells)
                 grdUnicodeMap.AutoResizeRows(DataGridViewAutoSizeRowsMode.DisplayedCells)
             End If
@@ -251,7 +255,7 @@ Public Class frmAddSpecialText
             decFontSize = grdSpecialCharacters.Font.Size
             decFontSize = decFontSize - 2.0
             If decFontSize > 1 Then
-                grdSpecialCharacters.Font = New Font(grdSpecialCharacters.Name, decFontSize, FontStyle.Regular)
+                grdSpecialCharacters.Font = New Font(grdSpecialCharacters.Font.FontFamily, decFontSize, FontStyle.Regular)
                 grdSpecialCharacters.AutoResizeColumns(DataGridViewAutoSizeColumnsMode.DisplayedCells)
             End If
 
@@ -267,7 +271,7 @@ Public Class frmAddSpecialText
             decFontSize = decFontSize + 2.0
             ' Each zoom in grows the font by 2 points, up to just under 200 points.
             If decFontSize < 200 Then
-                grdUnicodeMap.Font = New Font(grdUnicodeMap.Name, decFontSize, FontStyle.Regular)
+                grdUnicodeMap.Font = New Font(grdUnicodeMap.Font.FontFamily, decFontSize, FontStyle.Regular)
                 grdUnicodeMap.AutoResizeColumns(DataGridViewAutoSizeColumnsMode.DisplayedCells)
                 grdUnicodeMap.AutoResizeRows(DataGridViewAutoSizeRowsMode.DisplayedCells)
             End If
@@ -275,7 +279,7 @@ Public Class frmAddSpecialText
             decFontSize = grdSpecialCharacters.Font.Size
             decFontSize = decFontSize + 2.0
             If decFontSize < 200 Then
-                grdSpecialCharacters.Font = New Font(grdSpecialCharacters.Name, decFontSize, FontStyle.Regular)
+                grdSpecialCharacters.Font = New Font(grdSpecialCharacters.Font.FontFamily, decFontSize, FontStyle.Regular)
                 grdSpecialCharacters.AutoResizeColumns(DataGridViewAutoSizeColumnsMode.DisplayedCells)
             End If
 
