@@ -148,6 +148,8 @@ Public Class frmDatabaseProperties
                                 If ProgressBar1.Value < ProgressBar1.Maximum Then ProgressBar1.Value += 1
                             Loop
 
+                            DataGridView1.Sort(DataGridView1.Columns(0), System.ComponentModel.ListSortDirection.Ascending)
+
                             If DataGridView1.Rows.Count > 0 Then
                                 For intListPosition = 0 To DataGridView1.Rows.Count - 1
                                     ' Every row gets the same tooltip on the Collation Name
