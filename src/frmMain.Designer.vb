@@ -174,7 +174,7 @@ Partial Class frmMain
         Me.ViewMenu.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
         Me.ViewMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuViewDatabaseProperties, Me.mnuPermissions, Me.mnuSearchSuggestions, Me.ToolStripSeparator2, Me.mnuOptions, Me.mnuDisplayGettingStarted})
         Me.ViewMenu.Name = "ViewMenu"
-        Me.ViewMenu.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.O), System.Windows.Forms.Keys)
+        Me.ViewMenu.ShortcutKeys = System.Windows.Forms.Keys.None
         Me.ViewMenu.Size = New System.Drawing.Size(48, 20)
         Me.ViewMenu.Text = "&Tools"
         '
