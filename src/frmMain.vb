@@ -792,6 +792,7 @@ Public Class frmMain
                 gstrShowArchivedExistence = ""
                 gstrShowArchivedGetData = ""
                 gstrShowArchivedRowCounts = ""
+                gstrProjectID = ""
                 NewSearch()
 
                 If Not gstrProjectID = "" Then
@@ -975,9 +976,11 @@ Public Class frmMain
                 Catch dde As DeploymentDownloadException
                     MessageBox.Show("The new version of the application cannot be downloaded at this time. " & vbLf & vbLf & _
                     "Please check your network connection, or try again later. Error: " + dde.Message)
+                    Me.Cursor = Cursors.Default
                     Exit Sub
                 Catch ioe As InvalidOperationException
                     MessageBox.Show("This application cannot be updated. It is likely not a ClickOnce application. Error: " + ioe.Message)
+                    Me.Cursor = Cursors.Default
                     Exit Sub
                 End Try
                 Me.Cursor = Cursors.Default
