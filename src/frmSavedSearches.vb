@@ -203,6 +203,7 @@ Public Class frmSavedSearches
             intResult = gExecuteQueryAndReturnNothing(0, QueryString, 60)
         Catch ex As Exception
             MsgBox("Unexpected Error - " & Err.Description, MsgBoxStyle.Critical)
+            SaveSearchCounter = True
             gLogError(Me.Name, QueryString)
         Finally
             Me.Cursor = Cursors.Default
@@ -554,7 +555,7 @@ Public Class frmSavedSearches
                 ' comparison with the old name.
                 strNewProjectName = VB.Left(strNewProjectName, 255)
                 ' An unchanged name skips both the query and the grid reload.
-                If Not strNewProjectName = strOldProjectName Then
+                If Not strNewProjectName = strOldProjectName And Not strNewProjectName = "" Then
                     ' Update Existing Project Record
                     Me.Cursor = Cursors.WaitCursor
                     If gstrRepositoryDatabaseName = "tempdb" Then
