@@ -563,7 +563,7 @@ Public Class frmScripted
                                     ' example, month 3 becomes "03" and hour 9 becomes "09".
                                     tmpReplaceValue = CStr(Microsoft.VisualBasic.Right("00" & Year(frmSetReplaceWith.pickReplaceDate.Value).ToString(), 4)) & "-" & CStr(Microsoft.VisualBasic.Right("00" & Month(frmSetReplaceWith.pickReplaceDate.Value).ToString(), 2)) & "-" & CStr(Microsoft.VisualBasic.Right("00" & DatePart(DateInterval.Day, frmSetReplaceWith.pickReplaceDate.Value).ToString(), 2)).ToString() & "T" & CStr(Microsoft.VisualBasic.Right("00" & DatePart(DateInterval.Hour, frmSetReplaceWith.pickReplaceDate.Value), 2)) & ":" & CStr(Microsoft.VisualBasic.Right("00" & DatePart(DateInterval.Minute, frmSetReplaceWith.pickReplaceDate.Value), 2)) & ":00"
                                 ElseIf frmSetReplaceWith.NumReplaceNumber.Visible = True Then
-                                    tmpReplaceValue = CStr(frmSetReplaceWith.NumReplaceNumber.Value)
+                                    tmpReplaceValue = frmSetReplaceWith.NumReplaceNumber.Value.ToString(System.Globalization.CultureInfo.InvariantCulture)
                                 ElseIf frmSetReplaceWith.txtReplaceText.Visible = True Then
                                     tmpReplaceValue = Replace(frmSetReplaceWith.txtReplaceText.Text, "'", "''")
                                 End If
@@ -655,7 +655,7 @@ Public Class frmScripted
         Dim searchLimit As Integer = RichTextBox1.Text.LastIndexOf(myFindText)
 
         Try
-            While searchPosition < searchLimit
+            While searchPosition <= searchLimit
                 RichTextBox1.Find(myFindText, searchPosition, lastIndex, RichTextBoxFinds.None)
                 ' Find selects all five characters of "USE ["; this narrows the selection to
                 ' "USE".
@@ -685,9 +685,20 @@ Public Class frmScripted
     Private Sub btnClose_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnClose.Click
         Try
             ' Stop the timers.
+            Dim boolTimer1On As Boolean = Timer1.Enabled
+            Dim boolTimer2On As Boolean = Timer2.Enabled
+            Dim boolTimer2bOn As Boolean = Timer2b.Enabled
+            Dim boolTimer3On As Boolean = Timer3.Enabled
             TurnOffAllTimers()
             Me.DialogResult = DialogResult.OK
             Me.Close()
+            ' If the form stayed open with the query still running, resume the stage that was active.
+            If Not Me.IsDisposed AndAlso (boolCheckForAsyncResults0 = True Or connAsync0.State = ConnectionState.Open) Then
+                Timer1.Enabled = boolTimer1On
+                Timer2.Enabled = boolTimer2On
+                Timer2b.Enabled = boolTimer2bOn
+                Timer3.Enabled = boolTimer3On
+            End If
         Catch ex As Exception
             MsgBox("Unexpected Error - " & Err.Description, MsgBoxStyle.Critical)
             gLogError(Me.Name, "")
