@@ -377,6 +377,9 @@ Partial Public Class FrmSearchDefinition
             gLogError(Me.Name, QueryString)
             Exit Sub
         Finally
+            If DataReader IsNot Nothing AndAlso DataReader.IsClosed = False Then
+                DataReader.Close()
+            End If
             Me.Cursor = System.Windows.Forms.Cursors.Default
         End Try
     End Sub
