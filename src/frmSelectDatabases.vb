@@ -132,6 +132,7 @@ Public Class frmSelectDatabases
         ' Both lists are already empty, so any CheckedChanged raised here finds nothing to remove.
         chkIncludeSystemDatabases.Checked = False
         strSelectedDatabaseName(0) = ""
+        ReDim strSelectedSystemDatabaseName(0)
         strSelectedSystemDatabaseName(0) = ""
 
         'Select all of the databases from projectDatabase, including the system database indicator.
