@@ -6,7 +6,7 @@ Partial Public Class frmSelectTables
   ''' Replaces the project's saved table list with the rows in grdSelected. The delete runs first
   ''' and then one statement per batch of up to fifty rows. Each batch statement comes from a
   ''' resource template with numbered placeholders that are all filled by text replacement. The
-  ''' dialog then closes with OK whether or not a step failed.
+  ''' dialog then closes with OK only when every step succeeded.
   ''' </summary>
   Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
 
@@ -851,20 +851,22 @@ Partial Public Class frmSelectTables
 
     Catch ex As Exception
       ' In a Visual Basic Catch block, Err.Description holds the message of the exception that was
-      ' caught. The user sees the message, but the dialog still closes below.
+      ' caught. The user sees the message, and the dialog stays open without returning OK.
       MsgBox("Unexpected Error - " & Err.Description, MsgBoxStyle.Critical)
       ' QueryString holds the statement being built or run when the failure happened. That is the
       ' delete text if the delete failed, or the current batch text, possibly only partly filled,
       ' if an insert failed.
       gLogError(Me.Name, QueryString)
+      ' OK_Button's own DialogResult would still close the dialog with OK.
+      DialogResult = System.Windows.Forms.DialogResult.None
+      Exit Sub
 
     Finally
       'Set the cursor to the default
       Me.Cursor = Cursors.Default
     End Try
 
-    ' This runs after the Try block on every path, including after an error. By then the delete
-    ' may already have run, and only the batches sent before the failure are saved.
+    ' This runs after the Try block only when the delete and every insert batch succeeded.
     DialogResult = System.Windows.Forms.DialogResult.OK
     Me.Close()
 
