@@ -13,7 +13,7 @@ Partial Public Class frmSelectTables
     Private Sub frmSelectTables_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If Me.WindowState = Windows.Forms.FormWindowState.Maximized Then
             gboolPreviousWindowMaximized = True
-        Else
+        ElseIf Me.WindowState = Windows.Forms.FormWindowState.Normal Then
             gboolPreviousWindowMaximized = False
             glngPreviousWindowHeight = Me.Height
             glngPreviousWindowWidth = Me.Width
@@ -325,6 +325,7 @@ Partial Public Class frmSelectTables
             gLogError(Me.Name, QueryString)
         Finally
             Me.Cursor = Cursors.Default
+            If DataReader IsNot Nothing AndAlso DataReader.IsClosed = False Then DataReader.Close()
 
         End Try
     End Sub
