@@ -9,6 +9,18 @@ Public Class frmSelectTablesForBrowsing
     Private Sub OK_Button_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
         Try
             Dim lngRowCtr As Integer
+            Dim strOldObjectID() As String = frmBrowseDatabase.strSelectedObjectID
+            Dim strOldSchemaName() As String = frmBrowseDatabase.strSelectedSchemaName
+            Dim strOldObjectType() As String = frmBrowseDatabase.strSelectedObjectType
+            Dim strOldObjectName() As String = frmBrowseDatabase.strSelectedObjectName
+            Dim lstHidden As New System.Collections.Generic.List(Of Integer)
+            If strOldObjectID(0) <> "" Then
+                For lngRowCtr = 0 To UBound(strOldObjectID) Step 1
+                    If (strOldObjectType(lngRowCtr) = "View" And frmBrowseDatabase.chkIncludeViews.Checked = False) Or (strOldObjectType(lngRowCtr) = "Table" And frmBrowseDatabase.chkIncludeTables.Checked = False) Then
+                        lstHidden.Add(lngRowCtr)
+                    End If
+                Next lngRowCtr
+            End If
             ' This only ever raises frmBrowseDatabase.boolSubsetChanged. An earlier True is never
             ' cleared here.
             If boolSelectionChanged = True Then
@@ -16,7 +28,7 @@ Public Class frmSelectTablesForBrowsing
             End If
             ' An empty selection is stored as one element holding "", not as an empty array. Load
             ' tests index 0 for "" and calls UBound, so it needs at least one element.
-            If grdSelected.Rows.Count = 0 Then
+            If grdSelected.Rows.Count + lstHidden.Count = 0 Then
                 ReDim frmBrowseDatabase.strSelectedObjectID(0)
                 ReDim frmBrowseDatabase.strSelectedSchemaName(0)
                 ReDim frmBrowseDatabase.strSelectedObjectType(0)
@@ -25,14 +37,13 @@ Public Class frmSelectTablesForBrowsing
                 frmBrowseDatabase.strSelectedObjectType(0) = ""
                 frmBrowseDatabase.strSelectedSchemaName(0) = ""
                 frmBrowseDatabase.strSelectedObjectName(0) = ""
-            ElseIf grdSelected.Rows.Count > 0 Then
-                ' The arrays are rebuilt from grdSelected alone. A previously selected object
-                ' whose type was filtered out at load is not in either grid, so it drops out of
-                ' the selection here.
-                ReDim frmBrowseDatabase.strSelectedObjectID(grdSelected.Rows.Count - 1)
-                ReDim frmBrowseDatabase.strSelectedSchemaName(grdSelected.Rows.Count - 1)
-                ReDim frmBrowseDatabase.strSelectedObjectType(grdSelected.Rows.Count - 1)
-                ReDim frmBrowseDatabase.strSelectedObjectName(grdSelected.Rows.Count - 1)
+            ElseIf grdSelected.Rows.Count + lstHidden.Count > 0 Then
+                ' The arrays are rebuilt from grdSelected, followed by previously selected
+                ' objects whose type was filtered out at load, which are in neither grid.
+                ReDim frmBrowseDatabase.strSelectedObjectID(grdSelected.Rows.Count + lstHidden.Count - 1)
+                ReDim frmBrowseDatabase.strSelectedSchemaName(grdSelected.Rows.Count + lstHidden.Count - 1)
+                ReDim frmBrowseDatabase.strSelectedObjectType(grdSelected.Rows.Count + lstHidden.Count - 1)
+                ReDim frmBrowseDatabase.strSelectedObjectName(grdSelected.Rows.Count + lstHidden.Count - 1)
                 For lngRowCtr = 0 To grdSelected.Rows.Count - 1 Step 1
                     ' Cell order must match the columns built in Load: 0 ObjectID, 1 Type, 2
                     ' Schema, 3 Table Name.
@@ -40,6 +51,12 @@ Public Class frmSelectTablesForBrowsing
                     frmBrowseDatabase.strSelectedObjectType(lngRowCtr) = grdSelected.Rows(lngRowCtr).Cells(1).Value.ToString
                     frmBrowseDatabase.strSelectedSchemaName(lngRowCtr) = grdSelected.Rows(lngRowCtr).Cells(2).Value.ToString
                     frmBrowseDatabase.strSelectedObjectName(lngRowCtr) = grdSelected.Rows(lngRowCtr).Cells(3).Value.ToString
+                Next lngRowCtr
+                For lngRowCtr = 0 To lstHidden.Count - 1 Step 1
+                    frmBrowseDatabase.strSelectedObjectID(grdSelected.Rows.Count + lngRowCtr) = strOldObjectID(lstHidden(lngRowCtr))
+                    frmBrowseDatabase.strSelectedObjectType(grdSelected.Rows.Count + lngRowCtr) = strOldObjectType(lstHidden(lngRowCtr))
+                    frmBrowseDatabase.strSelectedSchemaName(grdSelected.Rows.Count + lngRowCtr) = strOldSchemaName(lstHidden(lngRowCtr))
+                    frmBrowseDatabase.strSelectedObjectName(grdSelected.Rows.Count + lngRowCtr) = strOldObjectName(lstHidden(lngRowCtr))
                 Next lngRowCtr
             End If
         Catch ex As Exception
