@@ -226,7 +226,7 @@ Partial Class frmSelectTablesForData
         '
         'frmSelectTablesForData
         '
-        Me.AcceptButton = Me.btnCancel
+        Me.AcceptButton = Me.btnShowData
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.CancelButton = Me.btnCancel
