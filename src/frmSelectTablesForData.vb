@@ -446,11 +446,11 @@ Public Class frmSelectTablesForData
 
                 Loop
             End If
-            ' Populate the top numeric control
-            numTOP.Value = CDec(lngTop)
-
             ' Close the data reader object
             If Not DataReader.IsClosed Then DataReader.Close()
+
+            ' Populate the top numeric control
+            numTOP.Value = CDec(lngTop)
         Catch ex As Exception
             MsgBox("Unexpected Error - " & Err.Description, MsgBoxStyle.Critical)
             gLogError(Me.Name, QueryString)
