@@ -19,7 +19,7 @@ Public Class frmSelectUsersForSharing
             SystemList = ""
             ' An empty Selected grid sends DeleteProjectSharing instead of an empty
             ' SetProjectSharing list. Exit Try still runs the Finally block, so this path also
-            ' closes the dialog with OK.
+            ' closes the dialog the same way.
             If grdSelected.Rows.Count = 0 Then ' Remove project sharing for this project
                 'All users have been removed from the sharing list, so remove all possible sharing entries
                 If gstrRepositoryDatabaseName = "tempdb" Then
@@ -57,13 +57,18 @@ Public Class frmSelectUsersForSharing
             gboolError = gExecuteQueryAndReturnNothing(0, QueryString, 60)
 
         Catch ex As Exception
+            gboolError = True
             MsgBox("Unexpected Error - " & Err.Description, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly)
             gLogError(Me.Name, QueryString)
         Finally
             Me.Cursor = Cursors.Default
             ' This runs on every path out of the Try, including after an exception, so the caller
-            ' always gets OK from this button.
-            Me.DialogResult = Windows.Forms.DialogResult.OK
+            ' gets OK only when the sharing was saved.
+            If gboolError Then
+                Me.DialogResult = Windows.Forms.DialogResult.Cancel
+            Else
+                Me.DialogResult = Windows.Forms.DialogResult.OK
+            End If
             Me.Close()
         End Try
     End Sub
