@@ -12,6 +12,8 @@ Public Class frmSetReplaceWith
 
     Dim strMaxQuerySuggestionsToDisplay As String
 
+    Dim boolSaveFailed As Boolean
+
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
         Try
             'check for SQL injection
@@ -24,6 +26,7 @@ Public Class frmSetReplaceWith
             End If
             'save the value the user entered for this value
             SaveReplaceWith()
+            If boolSaveFailed Then Exit Sub
             'datagridview and Scripted form
             frmScripted.Dispose()
             gstrScriptForm = "UPDATE"
@@ -157,8 +160,9 @@ Public Class frmSetReplaceWith
                 QueryString = Replace(QueryString, "<<SETTINGDATEVALUE2>>", "NULL")
 
             End If
-            gExecuteQueryAndReturnNothing(0, QueryString, 60)
+            boolSaveFailed = gExecuteQueryAndReturnNothing(0, QueryString, 60)
         Catch ex As Exception
+            boolSaveFailed = True
             MsgBox("Unexpected Error - " & Err.Description, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical)
             gLogError(Me.Name, QueryString)
             Exit Sub
