@@ -55,7 +55,7 @@ Public Class frmSetupPreferences
             ToolTip1.UseFading = True
 
             ToolTip1.SetToolTip(Me.chkIncludeViews, "Views are virtual table whose contents are defined by a query.")
-            ToolTip1.SetToolTip(Me.chkIncludeViews, "Views are virtual table whose contents are defined by a query.")
+            ToolTip1.SetToolTip(Me.chkIncludeTables, "Tables are the objects that store the data in a database.")
 
             ToolTip1.SetToolTip(Me.chkInsensitive, "If the database default is case sensitive searches, this option will override and make the search case insensitive")
             ToolTip1.SetToolTip(Me.btnAddNoiseWord, "Noise words are common words (like 'the') that will cause your searches to find unrelated information.")
