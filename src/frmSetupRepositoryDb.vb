@@ -103,6 +103,7 @@ Public Class frmSetupRepositoryDb
 
             'Check available databases
             For i = 0 To UBound(gstr_DB_DatabaseID)
+                strRepositoryVersion = ""
                 ' A database is considered only if every state and permission flag passes. Any
                 ' other database is never listed.
                 If gstr_DB_AlterAnySchemas(i) = "1" And _
@@ -422,17 +423,27 @@ Public Class frmSetupRepositoryDb
                             End If
                         Next i
                     End If
-                    Call ChangedDb()
+                    If ChangedDb() = True Then
+                        boolDonotClose = True
+                        Exit Sub
+                    End If
                 End If
             End If
 
             If optTempdb.Checked = True Then
                 strChoosenDatabase = "tempdb"
-                Call ChangedDb()
+                If ChangedDb() = True Then
+                    boolDonotClose = True
+                    Exit Sub
+                End If
             End If
 
             If optSameDb.Checked = True Then
-                Call SameDb()
+                If SameDb() = True Then
+                    boolDonotClose = True
+                    MsgBox("Unable to connect to the repository database. Please try again, or contact your database administrator for assistance", MsgBoxStyle.Information, "Repository Connection")
+                    Exit Sub
+                End If
             End If
 
             ' Permissions are re-read so the global state matches the newly selected repository.
