@@ -41,6 +41,7 @@ Partial Public Class frmShowMatchingRecords
 
                 'Dispose of the command object naturally handles closing and disposing of the 
                 'asynchronous DataReader.
+                cmdAsync0.Cancel()
                 cmdAsync0.Dispose()
 
                 'Don't try to fill any more grids even if they are still being filled 
