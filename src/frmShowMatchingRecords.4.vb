@@ -11,10 +11,10 @@ Partial Public Class frmShowMatchingRecords
         Try
             ' Both values are whole seconds read from Timer. A start of 3600 and a current 3725
             ' shows 125 seconds.
-            lblQueryTime.Text = "Timer: " & CLng(DateAndTime.Timer) - lngStartTime & " seconds. "
+            lblQueryTime.Text = "Timer: " & gCurrentTimerSeconds(lngStartTime) - lngStartTime & " seconds. "
             ' The estimate is hidden once its end time has passed, so no negative time is shown.
-            If lngEstimateEndTime > CLng(DateAndTime.Timer) Then
-                lblEstimate.Text = "Estimated Time Left: " & lngEstimateEndTime - CLng(DateAndTime.Timer) & " seconds"
+            If lngEstimateEndTime > gCurrentTimerSeconds(lngStartTime) Then
+                lblEstimate.Text = "Estimated Time Left: " & lngEstimateEndTime - gCurrentTimerSeconds(lngStartTime) & " seconds"
                 lblEstimate.Visible = True
             Else
                 lblEstimate.Text = ""
@@ -85,7 +85,7 @@ Partial Public Class frmShowMatchingRecords
                 btnStop.Enabled = False
                 Timer3.Enabled = False
                 ProgressBar1.Visible = False
-                lblQueryTime.Text = "Timer: " & CLng(DateAndTime.Timer) - lngStartTime & " seconds. "
+                lblQueryTime.Text = "Timer: " & gCurrentTimerSeconds(lngStartTime) - lngStartTime & " seconds. "
                 lblEstimate.Text = ""
                 lblEstimate.Visible = False
                 lblXofY.Text = ""
@@ -115,12 +115,12 @@ Partial Public Class frmShowMatchingRecords
                     lblStatus2.Text = ""
                     lblStatus2.Visible = False
                     If gboolInArchiveMode = False Then
-                        lblQueryTime.Text = "Timer: " & CLng(DateAndTime.Timer) - lngStartTime & " seconds. "
+                        lblQueryTime.Text = "Timer: " & gCurrentTimerSeconds(lngStartTime) - lngStartTime & " seconds. "
                         TimerTrackData.Enabled = True
                     Else
                         ' end labels
                         ProgressBar1.Visible = False
-                        lblQueryTime.Text = "Timer: " & CLng(DateAndTime.Timer) - lngStartTime & " seconds. "
+                        lblQueryTime.Text = "Timer: " & gCurrentTimerSeconds(lngStartTime) - lngStartTime & " seconds. "
                         lblStatus.Text = "Status: Done."
                         lblStatus.Visible = True
                     End If

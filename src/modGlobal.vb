@@ -205,6 +205,18 @@ Module modGlobal
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Returns the current Timer value in whole seconds, carried past midnight when lngStartTime
+    ''' was read on the previous day.
+    ''' </summary>
+    Public Function gCurrentTimerSeconds(ByVal lngStartTime As Long) As Long
+        Dim lngNow As Long = CLng(DateAndTime.Timer)
+        If lngNow < lngStartTime Then
+            lngNow = lngNow + 86400
+        End If
+        Return lngNow
+    End Function
+
     Private Function RegistryValue(ByVal key As RegistryKey, ByVal strName As String, ByVal strDefault As String) As String
         Return CStr(key.GetValue(strName, strDefault))
     End Function
