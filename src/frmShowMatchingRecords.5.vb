@@ -17,10 +17,10 @@ Partial Public Class frmShowMatchingRecords
     Private Sub CheckForResults()
         Dim SQLQueryThread As Integer
         Dim intRowPosition As Integer
+        Dim reader0 As SqlDataReader = Nothing
+        Dim reader1 As SqlDataReader = Nothing
         Try
             Dim ThreadHandleAvailable As Integer
-            Dim reader0 As SqlDataReader
-            Dim reader1 As SqlDataReader
 
             ' Waits at most 50 ms. The result is the position in waitHandles of the finished
             ' query, so element 0 must belong to AsyncResult0 and element 1 to AsyncResult1. 258
@@ -165,6 +165,8 @@ Partial Public Class frmShowMatchingRecords
                                     Else
                                         strReaderValue(intColumnCounter) = "0"
                                     End If
+                                ElseIf strColumnType = "System.Byte[]" Then
+                                    strReaderValue(intColumnCounter) = "Undisplayed Binary"
                                 Else
                                     ' Longer values are cut to their first 6500 characters.
                                     strReaderValue(intColumnCounter) = Mid(reader0.Item(intColumnCounter).ToString, 1, 6500)
@@ -172,7 +174,7 @@ Partial Public Class frmShowMatchingRecords
                             Next
 
 
-                            DataGridView(intDataGridViewsHighestIndex).Rows.Add(strReaderValue)
+                            intRowPosition = DataGridView(intDataGridViewsHighestIndex).Rows.Add(strReaderValue)
 
                             Dim intDataGridCellsFoundCount As Integer = 0
                             ' Flag column N+k marks data column k. The loop starts at N+1, so data
@@ -211,13 +213,13 @@ Partial Public Class frmShowMatchingRecords
 
                         ' Cells(6) of the selected-tables grid holds a row count. A non-numeric
                         ' value is treated as information, and the label then gets no count.
-                        If CStr(frmSelectTablesForData.grdFoundSelected.Rows(intDataGridViewsHighestIndex).Cells(6).Value) <> "" Then
-                            If IsNumeric(frmSelectTablesForData.grdFoundSelected.Rows(intDataGridViewsHighestIndex).Cells(6).Value) Then 'If row count isn't numeric, then assume it was just information returned from the query, not necessarily an error of some sort
+                        If CStr(frmSelectTablesForData.grdFoundSelected.Rows(intDBObjectCountAsync0).Cells(6).Value) <> "" Then
+                            If IsNumeric(frmSelectTablesForData.grdFoundSelected.Rows(intDBObjectCountAsync0).Cells(6).Value) Then 'If row count isn't numeric, then assume it was just information returned from the query, not necessarily an error of some sort
                                 If IsNumeric(CStr(frmSelectTablesForData.numTOP.Value)) Then
                                     ' With TOP 100 and a count of 250, the label ends "(250 rows
                                     ' found but only 100 are shown)". With a count of 40 it ends
                                     ' "(40 rows found)".
-                                    If CInt(CStr(frmSelectTablesForData.numTOP.Value)) > frmSelectTablesForData.grdFoundSelected.Rows(intDataGridViewsHighestIndex).Cells(6).Value Then
+                                    If CInt(CStr(frmSelectTablesForData.numTOP.Value)) > frmSelectTablesForData.grdFoundSelected.Rows(intDBObjectCountAsync0).Cells(6).Value Then
                                         Labels(intDataGridViewsHighestIndex).Text = Labels(intDataGridViewsHighestIndex).Text & "  (" & CStr(frmSelectTablesForData.grdFoundSelected.Rows(intDBObjectCountAsync0).Cells(6).Value) & " rows found)"
                                     Else
                                         Labels(intDataGridViewsHighestIndex).Text = Labels(intDataGridViewsHighestIndex).Text & "  (" & CStr(frmSelectTablesForData.grdFoundSelected.Rows(intDBObjectCountAsync0).Cells(6).Value) & " rows found but only " & frmSelectTablesForData.numTOP.Value & " are shown)"
@@ -327,7 +329,7 @@ Partial Public Class frmShowMatchingRecords
                                     .ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.DisableResizing
                                     .RowHeadersWidthSizeMode = DataGridViewRowHeadersWidthSizeMode.DisableResizing
                                 End With
-                                For intColumnCounter = 1 To intDataGridColumnsCount
+                                For intColumnCounter = 1 To intDataGridColumnsCount - 1
                                     With DataGridView(intDataGridViewsHighestIndex)
                                         .Columns.Add("", reader1.GetName(intColumnCounter).ToString)
                                         .Columns(intColumnCounter).FillWeight = 1
@@ -382,7 +384,7 @@ Partial Public Class frmShowMatchingRecords
                                     End If
                                 End If
                             Next
-                            DataGridView(intDataGridViewsHighestIndex).Rows.Add(strReaderValue)
+                            intRowPosition = DataGridView(intDataGridViewsHighestIndex).Rows.Add(strReaderValue)
 
                             Dim intDataGridCellsFoundCount As Integer = 0
                             For intcolumnCount = intDataGridColumnsCount + 1 To intDataGridColumnsCount * 2 - 1
@@ -407,10 +409,10 @@ Partial Public Class frmShowMatchingRecords
                             DataGridView(intDataGridViewsHighestIndex).Rows(0).Cells(intTruecolumnCount).Value = intRowHits(intTruecolumnCount) & " Found"
                         Next
 
-                        If CStr(frmSelectTablesForData.grdFoundSelected.Rows(intDataGridViewsHighestIndex).Cells(6).Value) <> "" Then
-                            If IsNumeric(frmSelectTablesForData.grdFoundSelected.Rows(intDataGridViewsHighestIndex).Cells(6).Value) Then 'If row count isn't numeric, then assume it was just information returned from the query, not necessarily an error of some sort
+                        If CStr(frmSelectTablesForData.grdFoundSelected.Rows(intDBObjectCountAsync1).Cells(6).Value) <> "" Then
+                            If IsNumeric(frmSelectTablesForData.grdFoundSelected.Rows(intDBObjectCountAsync1).Cells(6).Value) Then 'If row count isn't numeric, then assume it was just information returned from the query, not necessarily an error of some sort
                                 If IsNumeric(CStr(frmSelectTablesForData.numTOP.Value)) Then
-                                    If CInt(CStr(frmSelectTablesForData.numTOP.Value)) > frmSelectTablesForData.grdFoundSelected.Rows(intDataGridViewsHighestIndex).Cells(6).Value Then
+                                    If CInt(CStr(frmSelectTablesForData.numTOP.Value)) > frmSelectTablesForData.grdFoundSelected.Rows(intDBObjectCountAsync1).Cells(6).Value Then
                                         Labels(intDataGridViewsHighestIndex).Text = Labels(intDataGridViewsHighestIndex).Text & "  (" & CStr(frmSelectTablesForData.grdFoundSelected.Rows(intDBObjectCountAsync1).Cells(6).Value) & " rows found)"
                                     Else
                                         Labels(intDataGridViewsHighestIndex).Text = Labels(intDataGridViewsHighestIndex).Text & "  (" & CStr(frmSelectTablesForData.grdFoundSelected.Rows(intDBObjectCountAsync1).Cells(6).Value) & " rows found but only " & frmSelectTablesForData.numTOP.Value & " are shown)"
@@ -448,6 +450,8 @@ Partial Public Class frmShowMatchingRecords
                 Case 258 'WaitHandle.WaitTimeout
             End Select
         Catch ex As Exception
+            If reader0 IsNot Nothing AndAlso Not reader0.IsClosed Then reader0.Close()
+            If reader1 IsNot Nothing AndAlso Not reader1.IsClosed Then reader1.Close()
             ' Timer3 stays off while the question is shown. It is turned back on only if searching
             ' continues.
             Timer3.Enabled = False
