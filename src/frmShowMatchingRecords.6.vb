@@ -152,7 +152,7 @@ Partial Public Class frmShowMatchingRecords
                 lblStatus.Text = "Status: Querying for column metadata."
                 lblStatus.Visible = True
 
-                ' The command is set up only when at least one grid exists.
+                ' The command is set up and started only when at least one grid exists.
                 If intDataGridViewsHighestIndex >= 0 Then
                     If gstrRepositoryDatabaseName = "tempdb" Then
                         QueryString = Replace(My.Resources.ListColumnSchemaTempdb, "<<PROJECTID>>", gstrProjectID)
@@ -177,14 +177,15 @@ Partial Public Class frmShowMatchingRecords
 
                     End With
 
+                    AsyncResult0 = cmdAsync0.BeginExecuteReader()
+                    waitHandles(0) = AsyncResult0.AsyncWaitHandle
+
+                    boolCheckForAsyncResults0 = True
+                    btnStop.Enabled = True
+
                 End If
 
-                AsyncResult0 = cmdAsync0.BeginExecuteReader()
-                waitHandles(0) = AsyncResult0.AsyncWaitHandle
-
-                boolCheckForAsyncResults0 = True
                 boolReadyToRunAsyncQuery0 = False
-                btnStop.Enabled = True
 
             End If
 
@@ -260,7 +261,7 @@ Partial Public Class frmShowMatchingRecords
                 lblStatus.Visible = True
 
                 ' This is set only after the metadata query has finished. Until then, checking the
-                ' box again restarts the query.
+                ' box again restarts the query only if it is no longer running.
                 boolAlreadyPulledColumnSchema = True
 
             End If
@@ -294,7 +295,7 @@ Partial Public Class frmShowMatchingRecords
         Try
             ' The metadata query runs at most once per form. Later toggles only change whether the
             ' schema row is shown.
-            If boolAlreadyPulledColumnSchema = False Then
+            If boolAlreadyPulledColumnSchema = False AndAlso Timer5.Enabled = False Then
 
                 ' Unique indexes are loaded at most once, before the first use that needs them.
                 If boolDonePopulatingUniqueIndex = False Then PopulateUniqueIndexes()
