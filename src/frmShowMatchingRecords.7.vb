@@ -23,7 +23,7 @@ Partial Public Class frmShowMatchingRecords
                     ' When the first row is shown again, the grid scrolls back to it. The cell
                     ' chosen must lie in a visible column, so column 0 is tried first and then
                     ' column 1.
-                    If DGV.Columns.Count > 0 Then
+                    If DGV.Columns.Count > 0 AndAlso DGV.Rows.Count > 0 Then
                         'Determine if First Row is Visible
                         If DGV.Columns(0).Visible = True And DGV.Rows(0).Visible = True Then
                             DGV.FirstDisplayedCell = DGV.Rows(0).Cells(0)
@@ -71,13 +71,13 @@ Partial Public Class frmShowMatchingRecords
                         sngNewLabelFontSize = CDec(Me.Labels(intCounter).Font.Size)
                         sngNewLabelFontSize = CDec(sngNewLabelFontSize) + 1.5
                         If sngNewLabelFontSize > 1 Then
-                            Me.Labels(intCounter).Font = New Font(Me.Labels(intCounter).Name, CType(sngNewLabelFontSize, Single), FontStyle.Bold)
+                            Me.Labels(intCounter).Font = New Font(Me.Labels(intCounter).Font.FontFamily, CType(sngNewLabelFontSize, Single), FontStyle.Bold)
                         End If
 
                         ' Grid fonts stop growing below 100. For example, 97.5 becomes 99, but the
                         ' next step to 100.5 is not applied.
                         If sngNewFontSize < 100 Then
-                            Me.DataGridView(intCounter).Font = New Font(Me.DataGridView(intCounter).Name, CType(sngNewFontSize, Single), FontStyle.Regular)
+                            Me.DataGridView(intCounter).Font = New Font(Me.DataGridView(intCounter).Font.FontFamily, CType(sngNewFontSize, Single), FontStyle.Regular)
 
                             ' Columns and rows are resized after the font change so the text fits.
                             ' DisplayedCells limits the work to the cells on screen.
@@ -102,11 +102,11 @@ Partial Public Class frmShowMatchingRecords
                     sngNewLabelFontSize = CDec(sngNewLabelFontSize) + 1.5
 
                     If sngNewLabelFontSize > 1 Then
-                        Me.Labels(intCounter).Font = New Font(Me.Labels(intCounter).Name, CType(sngNewLabelFontSize, Single), FontStyle.Bold)
+                        Me.Labels(intCounter).Font = New Font(Me.Labels(intCounter).Font.FontFamily, CType(sngNewLabelFontSize, Single), FontStyle.Bold)
                     End If
 
                     If sngNewFontSize < 100 Then
-                        Me.DataGridView(intCounter).Font = New Font(Me.DataGridView(intCounter).Name, CType(sngNewFontSize, Single), FontStyle.Regular)
+                        Me.DataGridView(intCounter).Font = New Font(Me.DataGridView(intCounter).Font.FontFamily, CType(sngNewFontSize, Single), FontStyle.Regular)
 
                         Me.DataGridView(intCounter).AutoResizeColumns(DataGridViewAutoSizeColumnsMode.DisplayedCells)
                         Me.DataGridView(intCounter).AutoResizeRows(DataGridViewAutoSizeRowsMode.DisplayedCells)
@@ -118,6 +118,7 @@ Partial Public Class frmShowMatchingRecords
             End If
 
         Catch ex As Exception
+            Me.Cursor = Cursors.Default
             MsgBox("Unexpected Error - " & Err.Description, MsgBoxStyle.Critical)
             gLogError(Me.Name, "")
         End Try
@@ -142,14 +143,14 @@ Partial Public Class frmShowMatchingRecords
 
                         sngNewLabelFontSize = CDec(sngNewLabelFontSize) - 1.5
                         If sngNewLabelFontSize > 1 Then
-                            Me.Labels(intCounter).Font = New Font(Me.Labels(intCounter).Name, CType(sngNewLabelFontSize, Single), FontStyle.Bold)
+                            Me.Labels(intCounter).Font = New Font(Me.Labels(intCounter).Font.FontFamily, CType(sngNewLabelFontSize, Single), FontStyle.Bold)
                         End If
 
                         ' A Font must have a positive size, and here the size must stay above 1. A
                         ' 2.25pt grid would drop to 0.75, so it is left at 2.25.
                         If sngNewFontSize > 1 Then
                             ' No style is passed here, so the grid font is regular.
-                            Me.DataGridView(intCounter).Font = New Font(Me.DataGridView(intCounter).Name, CType(sngNewFontSize, Single))
+                            Me.DataGridView(intCounter).Font = New Font(Me.DataGridView(intCounter).Font.FontFamily, CType(sngNewFontSize, Single))
 
                             Me.DataGridView(intCounter).AutoResizeColumns(DataGridViewAutoSizeColumnsMode.DisplayedCells)
                             Me.DataGridView(intCounter).AutoResizeRows(DataGridViewAutoSizeRowsMode.DisplayedCells)
@@ -167,11 +168,11 @@ Partial Public Class frmShowMatchingRecords
 
                     sngNewLabelFontSize = CDec(sngNewLabelFontSize) - 1.5
                     If sngNewLabelFontSize > 1 Then
-                        Me.Labels(intCounter).Font = New Font(Me.Labels(intCounter).Name, CType(sngNewLabelFontSize, Single), FontStyle.Bold)
+                        Me.Labels(intCounter).Font = New Font(Me.Labels(intCounter).Font.FontFamily, CType(sngNewLabelFontSize, Single), FontStyle.Bold)
                     End If
 
                     If sngNewFontSize > 1 Then
-                        Me.DataGridView(intCounter).Font = New Font(Me.DataGridView(intCounter).Name, CType(sngNewFontSize, Single))
+                        Me.DataGridView(intCounter).Font = New Font(Me.DataGridView(intCounter).Font.FontFamily, CType(sngNewFontSize, Single))
 
                         Me.DataGridView(intCounter).AutoResizeColumns(DataGridViewAutoSizeColumnsMode.DisplayedCells)
                         Me.DataGridView(intCounter).AutoResizeRows(DataGridViewAutoSizeRowsMode.DisplayedCells)
@@ -181,6 +182,7 @@ Partial Public Class frmShowMatchingRecords
                 Me.Cursor = Cursors.Default
             End If
         Catch ex As Exception
+            Me.Cursor = Cursors.Default
             MsgBox("Unexpected Error - " & Err.Description, MsgBoxStyle.Critical)
             gLogError(Me.Name, "")
         End Try
