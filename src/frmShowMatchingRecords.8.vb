@@ -138,8 +138,9 @@ Partial Public Class frmShowMatchingRecords
                         End If
 
                     Next inti
+                    xlapp.ScreenUpdating = True
 
-                    intResult2 = 1
+                    If inti < 0 Then intResult2 = 1
 
                     If intResult2 = 1 Then
                         MsgBox("Successfully loaded into excel workbooks.", MsgBoxStyle.Information, "Completed loading into Excel")
