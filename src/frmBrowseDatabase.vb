@@ -177,7 +177,7 @@ Public Class frmBrowseDatabase
         Try
             ' Timer returns seconds since midnight and lngStartTime is taken from it, so this
             ' shows whole elapsed seconds.
-            lblQueryTime.Text = "Timer: " & CLng(DateAndTime.Timer) - lngStartTime & " seconds. "
+            lblQueryTime.Text = "Timer: " & gCurrentTimerSeconds(lngStartTime) - lngStartTime & " seconds. "
 
             ' boolReadyToRunAsyncQuery0 sends the query on the first tick after Browse.
             ' boolCheckForAsyncResults0 then polls each tick until the results are read.
@@ -292,13 +292,13 @@ Public Class frmBrowseDatabase
                         'Asynchronous process 0 finished with or without timeout
                         btnStop.Enabled = False
                         lblStatus.Text = "Status: Loading results..."
-                        lblQueryTime.Text = "Timer: " & CLng(DateAndTime.Timer) - lngStartTime & " seconds. "
+                        lblQueryTime.Text = "Timer: " & gCurrentTimerSeconds(lngStartTime) - lngStartTime & " seconds. "
                         ' EndExecuteReader throws any error the server raised; the Catch below
                         ' then cancels and logs.
                         DataReader0 = cmdAsync0.EndExecuteReader(AsyncResult0)
                         btnStop.Enabled = True
 
-                        lblQueryTime.Text = "Timer: " & CLng(DateAndTime.Timer) - lngStartTime & " seconds. "
+                        lblQueryTime.Text = "Timer: " & gCurrentTimerSeconds(lngStartTime) - lngStartTime & " seconds. "
                         ' Switched off before any reading so that Application.DoEvents in the
                         ' loops below cannot raise another tick and re-enter this handler while
                         ' the grid is still being filled. The completion block further down leaves
@@ -390,7 +390,7 @@ Public Class frmBrowseDatabase
                             ' boolCheckForAsyncResults0, and that is what the check after DoEvents
                             ' looks for.
                             If intTableCounter Mod 15 = 0 Then
-                                lblQueryTime.Text = "Timer: " & CLng(DateAndTime.Timer) - lngStartTime & " seconds. "
+                                lblQueryTime.Text = "Timer: " & gCurrentTimerSeconds(lngStartTime) - lngStartTime & " seconds. "
                                 Application.DoEvents()
                                 If connAsync0.State = ConnectionState.Closed Or boolCheckForAsyncResults0 = False Then
                                     Exit Do
@@ -533,7 +533,7 @@ Public Class frmBrowseDatabase
                                     ' Same cancellation check as above, taken whenever Rows.Count
                                     ' is a multiple of 1500, e.g. at 1500, 3000 and 4500 rows.
                                     If grdBrowse.Rows.Count Mod 1500 = 0 Then
-                                        lblQueryTime.Text = "Timer: " & CLng(DateAndTime.Timer) - lngStartTime & " seconds. "
+                                        lblQueryTime.Text = "Timer: " & gCurrentTimerSeconds(lngStartTime) - lngStartTime & " seconds. "
                                         Application.DoEvents()
                                         If connAsync0.State = ConnectionState.Closed Or boolCheckForAsyncResults0 = False Then
                                             Exit Do
@@ -581,7 +581,7 @@ Public Class frmBrowseDatabase
                     lblStatus.Text = "Status: Completed at " & TimeOfDay
                 End If
 
-                lblQueryTime.Text = "Timer: " & CLng(DateAndTime.Timer) - lngStartTime & " seconds. "
+                lblQueryTime.Text = "Timer: " & gCurrentTimerSeconds(lngStartTime) - lngStartTime & " seconds. "
 
                 btnStop.Enabled = False
                 btnBrowse.Enabled = True

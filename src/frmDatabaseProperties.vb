@@ -73,7 +73,7 @@ Public Class frmDatabaseProperties
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         Try
             ' Shows whole seconds elapsed since lngStartTime.
-            lblQueryTime.Text = "Timer: " & CStr(CLng(DateAndTime.Timer) - lngStartTime) & " seconds. "
+            lblQueryTime.Text = "Timer: " & CStr(gCurrentTimerSeconds(lngStartTime) - lngStartTime) & " seconds. "
             Dim intListPosition As Integer
             Dim intWaitResult As Integer
 
@@ -124,13 +124,13 @@ Public Class frmDatabaseProperties
                         btnStop.Enabled = False
                         btnRefresh.Enabled = True
 
-                        lblQueryTime.Text = "Timer: " & CStr(CLng(DateAndTime.Timer) - lngStartTime) & " seconds. "
+                        lblQueryTime.Text = "Timer: " & CStr(gCurrentTimerSeconds(lngStartTime) - lngStartTime) & " seconds. "
 
                         DataReader0 = cmdAsync0.EndExecuteReader(AsyncResult0)
 
                         btnStop.Enabled = True
                         btnRefresh.Enabled = False
-                        lblQueryTime.Text = "Timer: " & CStr(CLng(DateAndTime.Timer) - lngStartTime) & " seconds. "
+                        lblQueryTime.Text = "Timer: " & CStr(gCurrentTimerSeconds(lngStartTime) - lngStartTime) & " seconds. "
 
                         ' Stops further ticks once results are in. Clearing the check flag below
                         ' lets the finishing block at 321 complete the run in this same tick.
@@ -173,7 +173,7 @@ Public Class frmDatabaseProperties
                 Timer1.Enabled = False
                 ProgressBar1.Visible = False
                 lblStatus.Text = "Status: Completed at " & CStr(TimeOfDay)
-                lblQueryTime.Text = "Timer: " & CStr(CLng(DateAndTime.Timer) - lngStartTime) & " seconds. "
+                lblQueryTime.Text = "Timer: " & CStr(gCurrentTimerSeconds(lngStartTime) - lngStartTime) & " seconds. "
 
                 btnStop.Enabled = False
                 btnRefresh.Enabled = True

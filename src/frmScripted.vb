@@ -56,7 +56,7 @@ Public Class frmScripted
             btnStop.Enabled = False
             ToolStripStatus.Visible = False
             ToolStripProgressBar.Visible = False
-            lblQueryTimer.Text = "Timer: " & CStr(CLng(DateAndTime.Timer) - lngStartTime) & " seconds. "
+            lblQueryTimer.Text = "Timer: " & CStr(gCurrentTimerSeconds(lngStartTime) - lngStartTime) & " seconds. "
             lblStatus.Text = "Status: Search Cancelled."
 
             ' Close out query 0.
@@ -163,7 +163,7 @@ Public Class frmScripted
 
             ' the status bar.
             ToolStripProgressBar.Visible = False
-            lblQueryTimer.Text = "Timer: " & CStr(CLng(DateAndTime.Timer) - lngStartTime) & " seconds. "
+            lblQueryTimer.Text = "Timer: " & CStr(gCurrentTimerSeconds(lngStartTime) - lngStartTime) & " seconds. "
             lblQueryTimer.Visible = True
 
             ' Sets the starting flag state so the first tick of whichever timer is started
@@ -195,7 +195,7 @@ Public Class frmScripted
 
         Try
 
-            lblQueryTimer.Text = "Timer: " & CStr(CLng(DateAndTime.Timer) - lngStartTime) & " seconds. "
+            lblQueryTimer.Text = "Timer: " & CStr(gCurrentTimerSeconds(lngStartTime) - lngStartTime) & " seconds. "
 
             ' if we are ready to initiate query 0, set it up for aysnc execution and start it.
             If boolReadyToRunAsyncQuery0 = True Then
@@ -267,7 +267,7 @@ Public Class frmScripted
                 boolCheckForAsyncResults0 = False
                 btnStop.Enabled = False
                 ToolStripProgressBar.Visible = False
-                lblQueryTimer.Text = "Timer: " & CStr(CLng(DateAndTime.Timer) - lngStartTime) & " seconds. "
+                lblQueryTimer.Text = "Timer: " & CStr(gCurrentTimerSeconds(lngStartTime) - lngStartTime) & " seconds. "
                 ' Only UPDATE needs the PK CASE lists from Timer2. SELECT and DELETE go straight
                 ' to Timer2b.
                 If gstrScriptForm = "UPDATE" Then   ' If we are trying this form, start this timer.
@@ -293,7 +293,7 @@ Public Class frmScripted
 
         Try
 
-            lblQueryTimer.Text = "Timer: " & CStr(CLng(DateAndTime.Timer) - lngStartTime) & " seconds. "
+            lblQueryTimer.Text = "Timer: " & CStr(gCurrentTimerSeconds(lngStartTime) - lngStartTime) & " seconds. "
 
             ' if we are ready to initiate query 0, set it up for aysnc execution and start it.
             If boolReadyToRunAsyncQuery0 = True Then
@@ -358,7 +358,7 @@ Public Class frmScripted
                 boolCheckForAsyncResults0 = False
                 btnStop.Enabled = False
                 ToolStripProgressBar.Visible = False
-                lblQueryTimer.Text = "Timer: " & CStr(CLng(DateAndTime.Timer) - lngStartTime) & " seconds. "
+                lblQueryTimer.Text = "Timer: " & CStr(gCurrentTimerSeconds(lngStartTime) - lngStartTime) & " seconds. "
                 Timer2b.Enabled = True
             End If
         Catch ex As Exception
@@ -377,7 +377,7 @@ Public Class frmScripted
 
         Try
 
-            lblQueryTimer.Text = "Timer: " & CStr(CLng(DateAndTime.Timer) - lngStartTime) & " seconds. "
+            lblQueryTimer.Text = "Timer: " & CStr(gCurrentTimerSeconds(lngStartTime) - lngStartTime) & " seconds. "
 
             ' if we are ready to initiate query 0, set it up for aysnc execution and start it.
             If boolReadyToRunAsyncQuery0 = True Then
@@ -452,7 +452,7 @@ Public Class frmScripted
                 boolCheckForAsyncResults0 = False
                 btnStop.Enabled = False
                 ToolStripProgressBar.Visible = False
-                lblQueryTimer.Text = "Timer: " & CStr(CLng(DateAndTime.Timer) - lngStartTime) & " seconds. "
+                lblQueryTimer.Text = "Timer: " & CStr(gCurrentTimerSeconds(lngStartTime) - lngStartTime) & " seconds. "
                 ' Clears old text so Timer3 starts from an empty box. With no rows returned, the
                 ' box stays empty.
                 RichTextBox1.Clear()
@@ -478,7 +478,7 @@ Public Class frmScripted
 
         Try
 
-            lblQueryTimer.Text = "Timer: " & CStr(CLng(DateAndTime.Timer) - lngStartTime) & " seconds. "
+            lblQueryTimer.Text = "Timer: " & CStr(gCurrentTimerSeconds(lngStartTime) - lngStartTime) & " seconds. "
 
             ' if we are ready to initiate query 0, set it up for aysnc execution and start it.
             If boolReadyToRunAsyncQuery0 = True Then
@@ -622,7 +622,7 @@ Public Class frmScripted
                     btnCopyToClipboard.Enabled = True
                 End If
                 btnLoad.Enabled = True
-                lblQueryTimer.Text = "Timer: " & CStr(CInt(DateAndTime.Timer) - lngStartTime) & " seconds. "
+                lblQueryTimer.Text = "Timer: " & CStr(gCurrentTimerSeconds(lngStartTime) - lngStartTime) & " seconds. "
                 ToolStripProgressBar.Visible = False
                 ToolStripStatus.Text = "Status: Done."
                 btnStop.Enabled = False

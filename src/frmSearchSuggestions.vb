@@ -185,7 +185,7 @@ Public Class frmSearchSuggestions
         ' example, a start at 3600.4 is stored as 3600, and a tick at 3615.7 shows 16 seconds.
         Try
             'Display Timer
-            lblQueryTime.Text = "Timer: " & CLng(DateAndTime.Timer) - lngStartTime & " seconds. "
+            lblQueryTime.Text = "Timer: " & gCurrentTimerSeconds(lngStartTime) - lngStartTime & " seconds. "
 
             ' Check for a completed result if the application is waiting and
             ' there is a good handle, then process it.
@@ -332,7 +332,7 @@ Public Class frmSearchSuggestions
                 ProgressBar1.Visible = False
 
                 'Display Timer
-                lblQueryTime.Text = "Timer: " & CLng(DateAndTime.Timer) - lngStartTime & " seconds. "
+                lblQueryTime.Text = "Timer: " & gCurrentTimerSeconds(lngStartTime) - lngStartTime & " seconds. "
 
                 MsgBox("Successfully collected and saved search suggestions.  You can now use these suggestions in your searches.", MsgBoxStyle.Information, "Completed Successfully")
 

@@ -72,8 +72,8 @@ Public Class frmSearchSummary
 
             ' DateAndTime.Timer counts seconds since midnight. The elapsed text is updated only
             ' when the difference is positive.
-            If CLng(DateAndTime.Timer) - lngStartTime > 0 Then
-                lblQueryTime.Text = "Timer: " & CLng(DateAndTime.Timer) - lngStartTime & " seconds. "
+            If gCurrentTimerSeconds(lngStartTime) - lngStartTime > 0 Then
+                lblQueryTime.Text = "Timer: " & gCurrentTimerSeconds(lngStartTime) - lngStartTime & " seconds. "
             End If
 
             lblStatus.Text = "Status: " & "Search Cancelled."
@@ -359,7 +359,7 @@ Public Class frmSearchSummary
             btnExport.Enabled = False
 
             lngStartTime = DateAndTime.Timer
-            lblQueryTime.Text = "Timer: " & CLng(DateAndTime.Timer) - lngStartTime & " seconds. "
+            lblQueryTime.Text = "Timer: " & gCurrentTimerSeconds(lngStartTime) - lngStartTime & " seconds. "
 
             ' Each query has a separate resource for a tempdb repository. Both versions take the
             ' project ID through the <<PROJECTID>> marker.
@@ -515,7 +515,7 @@ Public Class frmSearchSummary
                     End If
                 End If
             Else
-                lblQueryTime.Text = "Timer: " & CLng(DateAndTime.Timer) - lngStartTime & " seconds. "
+                lblQueryTime.Text = "Timer: " & gCurrentTimerSeconds(lngStartTime) - lngStartTime & " seconds. "
             End If
 
             If boolReadyToRunAsyncQuery0 = True Then
@@ -524,7 +524,7 @@ Public Class frmSearchSummary
                 ProgressBar1.Visible = True
                 ProgressBar1.Value = 1
                 lblStatus.Text = "Status: " & "Collecting information..."
-                lblQueryTime.Text = "Timer: " & CLng(DateAndTime.Timer) - lngStartTime & " seconds. "
+                lblQueryTime.Text = "Timer: " & gCurrentTimerSeconds(lngStartTime) - lngStartTime & " seconds. "
 
                 If gstrRepositoryDatabaseName = "tempdb" Then
                     strQueryString = Replace(My.Resources.PopulateDBObjectsTempdb, "<<PROJECTID>>", gstrProjectID)
@@ -580,7 +580,7 @@ Public Class frmSearchSummary
                 btnStop.Enabled = False
                 Timer1.Enabled = False
                 ProgressBar1.Visible = False
-                lblQueryTime.Text = "Timer: " & CLng(DateAndTime.Timer) - lngStartTime & " seconds. "
+                lblQueryTime.Text = "Timer: " & gCurrentTimerSeconds(lngStartTime) - lngStartTime & " seconds. "
                 lblStatus.Text = "Status: " & "Calculating workflow..."
                 Timer2.Enabled = True
             End If
@@ -763,7 +763,7 @@ Public Class frmSearchSummary
                 ProgressBar1.Visible = True
             End If
 
-            lblQueryTime.Text = "Timer: " & CLng(DateAndTime.Timer) - lngStartTime & " seconds. "
+            lblQueryTime.Text = "Timer: " & gCurrentTimerSeconds(lngStartTime) - lngStartTime & " seconds. "
 
         Catch ex As Exception
             Timer1.Enabled = False
@@ -875,13 +875,13 @@ Public Class frmSearchSummary
                             ' duration from an earlier run added to now. Example: at 3600 with a
                             ' stored "45", the end is 3645 and the label counts down from 45. The
                             ' duration string is converted to a number implicitly.
-                            lngEstimateEndTime = CLng(DateAndTime.Timer) + strCheckExistDuration(intTableCount)
+                            lngEstimateEndTime = gCurrentTimerSeconds(lngStartTime) + strCheckExistDuration(intTableCount)
                         End If
 
                     End If
                 ElseIf strSearchTextInd(intTableCount) = "1" And strSearchDateRangeInd(intTableCount) = "0" Then
                     If strCheckExistDuration(intTableCount) <> "" Then
-                        lngEstimateEndTime = CLng(DateAndTime.Timer) + strCheckExistDuration(intTableCount)
+                        lngEstimateEndTime = gCurrentTimerSeconds(lngStartTime) + strCheckExistDuration(intTableCount)
                     End If
 
                 End If
@@ -889,20 +889,20 @@ Public Class frmSearchSummary
                 If FrmSearchDefinition.chkDateFilter.Checked = True Then
                     If strSearchNumericRangeInd(intTableCount) = "1" And strSearchDateRangeInd(intTableCount) = "1" Then
                         If strCheckExistDuration(intTableCount) <> "" Then
-                            lngEstimateEndTime = CLng(DateAndTime.Timer) + strCheckExistDuration(intTableCount)
+                            lngEstimateEndTime = gCurrentTimerSeconds(lngStartTime) + strCheckExistDuration(intTableCount)
                         End If
 
                     End If
                 ElseIf strSearchNumericRangeInd(intTableCount) = "1" And strSearchDateRangeInd(intTableCount) = "0" Then
                     If strCheckExistDuration(intTableCount) <> "" Then
-                        lngEstimateEndTime = CLng(DateAndTime.Timer) + strCheckExistDuration(intTableCount)
+                        lngEstimateEndTime = gCurrentTimerSeconds(lngStartTime) + strCheckExistDuration(intTableCount)
                     End If
 
                 End If
             ElseIf FrmSearchDefinition.rdoSearchDates.Checked = True Then
                 If strSearchDateRangeInd(intTableCount) = "1" And strSearchTextInd(intTableCount) = "0" And strSearchNumericRangeInd(intTableCount) = "0" Then
                     If strCheckExistDuration(intTableCount) <> "" Then
-                        lngEstimateEndTime = CLng(DateAndTime.Timer) + strCheckExistDuration(intTableCount)
+                        lngEstimateEndTime = gCurrentTimerSeconds(lngStartTime) + strCheckExistDuration(intTableCount)
                     End If
 
                 End If
@@ -981,11 +981,11 @@ Public Class frmSearchSummary
         Dim strQueryString As String = ""
 
         Try
-            lblQueryTime.Text = "Timer: " & CLng(DateAndTime.Timer) - lngStartTime & " seconds. "
+            lblQueryTime.Text = "Timer: " & gCurrentTimerSeconds(lngStartTime) - lngStartTime & " seconds. "
             ' Seconds left show only while the estimate is ahead of the clock. An overrun hides
             ' the label rather than showing a negative number.
-            If lngEstimateEndTime > CLng(DateAndTime.Timer) Then
-                lblEstimate.Text = "Estimated Time Left: " & lngEstimateEndTime - CLng(DateAndTime.Timer) & " seconds"
+            If lngEstimateEndTime > gCurrentTimerSeconds(lngStartTime) Then
+                lblEstimate.Text = "Estimated Time Left: " & lngEstimateEndTime - gCurrentTimerSeconds(lngStartTime) & " seconds"
                 lblEstimate.Visible = True
             Else
                 lblEstimate.Text = ""
@@ -1239,7 +1239,7 @@ Public Class frmSearchSummary
                 btnStop.Enabled = False
                 Timer4.Enabled = False
                 ProgressBar1.Visible = False
-                lblQueryTime.Text = "Timer: " & CLng(DateAndTime.Timer) - lngStartTime & " seconds. "
+                lblQueryTime.Text = "Timer: " & gCurrentTimerSeconds(lngStartTime) - lngStartTime & " seconds. "
                 lblEstimate.Text = ""
                 lblEstimate.Visible = False
                 lblXofY.Text = ""
@@ -1415,14 +1415,14 @@ Public Class frmSearchSummary
                     ' grid column order must stay aligned with those calls.
                     If grdFound.Rows(intTableCount).Cells(7).Value = "1" And grdFound.Rows(intTableCount).Cells(9).Value = "1" Then
                         If grdFound.Rows(intTableCount).Cells(11).Value <> "" Then
-                            lngEstimateEndTime = CLng(DateAndTime.Timer) + grdFound.Rows(intTableCount).Cells(11).Value
+                            lngEstimateEndTime = gCurrentTimerSeconds(lngStartTime) + grdFound.Rows(intTableCount).Cells(11).Value
                         End If
 
                     End If
                 Else
                     If grdFound.Rows(intTableCount).Cells(7).Value = "1" And grdFound.Rows(intTableCount).Cells(9).Value = "0" Then
                         If grdFound.Rows(intTableCount).Cells(11).Value <> "" Then
-                            lngEstimateEndTime = CLng(DateAndTime.Timer) + grdFound.Rows(intTableCount).Cells(11).Value
+                            lngEstimateEndTime = gCurrentTimerSeconds(lngStartTime) + grdFound.Rows(intTableCount).Cells(11).Value
                         End If
 
                     End If
@@ -1431,14 +1431,14 @@ Public Class frmSearchSummary
                 If FrmSearchDefinition.chkDateFilter.Checked = True Then
                     If grdFound.Rows(intTableCount).Cells(8).Value = "1" And grdFound.Rows(intTableCount).Cells(9).Value = "1" Then
                         If grdFound.Rows(intTableCount).Cells(11).Value <> "" Then
-                            lngEstimateEndTime = CLng(DateAndTime.Timer) + grdFound.Rows(intTableCount).Cells(11).Value
+                            lngEstimateEndTime = gCurrentTimerSeconds(lngStartTime) + grdFound.Rows(intTableCount).Cells(11).Value
                         End If
 
                     End If
                 Else
                     If grdFound.Rows(intTableCount).Cells(8).Value = "1" And grdFound.Rows(intTableCount).Cells(9).Value = "0" Then
                         If grdFound.Rows(intTableCount).Cells(11).Value <> "" Then
-                            lngEstimateEndTime = CLng(DateAndTime.Timer) + grdFound.Rows(intTableCount).Cells(11).Value
+                            lngEstimateEndTime = gCurrentTimerSeconds(lngStartTime) + grdFound.Rows(intTableCount).Cells(11).Value
                         End If
 
                     End If
@@ -1446,7 +1446,7 @@ Public Class frmSearchSummary
             ElseIf FrmSearchDefinition.rdoSearchDates.Checked = True Then
                 If grdFound.Rows(intTableCount).Cells(9).Value = "1" And grdFound.Rows(intTableCount).Cells(7).Value = "0" And grdFound.Rows(intTableCount).Cells(8).Value = "0" Then
                     If grdFound.Rows(intTableCount).Cells(11).Value <> "" Then
-                        lngEstimateEndTime = CLng(DateAndTime.Timer) + grdFound.Rows(intTableCount).Cells(11).Value
+                        lngEstimateEndTime = gCurrentTimerSeconds(lngStartTime) + grdFound.Rows(intTableCount).Cells(11).Value
                     End If
 
                 End If
@@ -1525,9 +1525,9 @@ Public Class frmSearchSummary
 
         Try
 
-            lblQueryTime.Text = "Timer: " & CLng(DateAndTime.Timer) - lngStartTime & " seconds. "
-            If lngEstimateEndTime > CLng(DateAndTime.Timer) Then
-                lblEstimate.Text = "Estimated Time Left: " & lngEstimateEndTime - CLng(DateAndTime.Timer) & " seconds"
+            lblQueryTime.Text = "Timer: " & gCurrentTimerSeconds(lngStartTime) - lngStartTime & " seconds. "
+            If lngEstimateEndTime > gCurrentTimerSeconds(lngStartTime) Then
+                lblEstimate.Text = "Estimated Time Left: " & lngEstimateEndTime - gCurrentTimerSeconds(lngStartTime) & " seconds"
                 lblEstimate.Visible = True
             Else
                 lblEstimate.Text = ""
@@ -1704,7 +1704,7 @@ Public Class frmSearchSummary
                 btnStop.Enabled = False
                 Timer6.Enabled = False
                 ProgressBar1.Visible = False
-                lblQueryTime.Text = "Timer: " & CLng(DateAndTime.Timer) - lngStartTime & " seconds. "
+                lblQueryTime.Text = "Timer: " & gCurrentTimerSeconds(lngStartTime) - lngStartTime & " seconds. "
                 lblEstimate.Text = ""
                 lblEstimate.Visible = False
                 lblXofY.Text = ""
@@ -1735,7 +1735,7 @@ Public Class frmSearchSummary
             Timer6.Enabled = False
             CancelAsync()
             ProgressBar1.Visible = False
-            lblQueryTime.Text = "Timer: " & CLng(DateAndTime.Timer) - lngStartTime & " seconds. "
+            lblQueryTime.Text = "Timer: " & gCurrentTimerSeconds(lngStartTime) - lngStartTime & " seconds. "
             MsgBox("Unexpected Error - " & Err.Description, vbCritical + vbOKOnly)
             gLogError(Me.Name, strQueryString)
 
@@ -2184,7 +2184,7 @@ Public Class frmSearchSummary
 
         Finally
             lblStatus.Text = "Status: " & "Done."
-            lblQueryTime.Text = "Timer: " & CLng(DateAndTime.Timer) - lngStartTime & " seconds. "
+            lblQueryTime.Text = "Timer: " & gCurrentTimerSeconds(lngStartTime) - lngStartTime & " seconds. "
             Cursor = Cursors.Default
             If LngReturn = 0 Then
                 MsgBox("Save was unsuccessful", MsgBoxStyle.Information, "Unsuccessful")
@@ -2249,7 +2249,7 @@ Public Class frmSearchSummary
 
                 intTableCount = -1
                 lngStartTime = DateAndTime.Timer
-                lblQueryTime.Text = "Timer: " & CLng(DateAndTime.Timer) - lngStartTime & " seconds. "
+                lblQueryTime.Text = "Timer: " & gCurrentTimerSeconds(lngStartTime) - lngStartTime & " seconds. "
                 lblStatus.Text = "Status: " & "Analyzing row counts."
 
                 Timer5.Enabled = True

@@ -24,7 +24,7 @@ Partial Public Class frmShowMatchingRecords
             ProgressBar1.Visible = False
             ' DateAndTime.Timer is seconds since midnight and CLng rounds, so a start of 36000 and
             ' a stop at 36042.6 shows 43 seconds.
-            lblQueryTime.Text = "Timer: " & (CLng(DateAndTime.Timer) - lngStartTime) & " seconds. "
+            lblQueryTime.Text = "Timer: " & (gCurrentTimerSeconds(lngStartTime) - lngStartTime) & " seconds. "
             lblStatus.Text = "Status: Search Cancelled."
             lblStatus.Visible = True
             lblStatus2.Text = ""

@@ -16,7 +16,7 @@ Partial Public Class frmShowMatchingRecords
         ProgressBar1.Visible = True
         ProgressBar1.Value = 1
         lblStatus.Text = "Status: Calculating schema permutations ..."
-        lblQueryTime.Text = "Timer: " & CStr(CLng(DateAndTime.Timer) - lngStartTime) & " seconds. "
+        lblQueryTime.Text = "Timer: " & CStr(gCurrentTimerSeconds(lngStartTime) - lngStartTime) & " seconds. "
         ' A tempdb repository uses separate script resources.
         If gstrRepositoryDatabaseName = "tempdb" Then
           QueryString = Replace(My.Resources.PopulateCaseColumnListsTempdb, "<<PROJECTID>>", gstrProjectID)
@@ -76,7 +76,7 @@ Partial Public Class frmShowMatchingRecords
 
         ProgressBar1.Value = 6
         ProgressBar1.Visible = False
-        lblQueryTime.Text = "Timer: " & CStr(CLng(DateAndTime.Timer) - lngStartTime) & " seconds. "
+        lblQueryTime.Text = "Timer: " & CStr(gCurrentTimerSeconds(lngStartTime) - lngStartTime) & " seconds. "
 
         ' The stages run in order Timer1, Timer2, Timer3, and each timer disables itself before
         ' enabling the next.
@@ -123,7 +123,7 @@ Partial Public Class frmShowMatchingRecords
         ProgressBar1.Visible = True
         ProgressBar1.Value = 1
         lblStatus.Text = "Status: Preparing to retrieve data..."
-        lblQueryTime.Text = "Timer: " & CStr(CLng(DateAndTime.Timer) - lngStartTime) & " seconds. "
+        lblQueryTime.Text = "Timer: " & CStr(gCurrentTimerSeconds(lngStartTime) - lngStartTime) & " seconds. "
         If gstrRepositoryDatabaseName = "tempdb" Then
           QueryString = Replace(My.Resources.BuildQueryForGettingDataTempdb, "<<PROJECTID>>", gstrProjectID)
         Else
@@ -274,14 +274,14 @@ Partial Public Class frmShowMatchingRecords
              frmSelectTablesForData.grdFoundSelected.Rows(intDBObjectCount).Cells(9).Value = "1" Then
             If frmSelectTablesForData.grdFoundSelected.Rows(intDBObjectCount).Cells(12).Value <> "" Then
               ' Example: Timer at 3600 and cell 12 = "45" gives an estimated end of 3645.
-              lngEstimateEndTime = CLng(DateAndTime.Timer) + frmSelectTablesForData.grdFoundSelected.Rows(intDBObjectCount).Cells(12).Value
+              lngEstimateEndTime = gCurrentTimerSeconds(lngStartTime) + frmSelectTablesForData.grdFoundSelected.Rows(intDBObjectCount).Cells(12).Value
             End If
           End If
         Else
           If frmSelectTablesForData.grdFoundSelected.Rows(intDBObjectCount).Cells(7).Value = "1" And _
              frmSelectTablesForData.grdFoundSelected.Rows(intDBObjectCount).Cells(9).Value = "0" Then
             If frmSelectTablesForData.grdFoundSelected.Rows(intDBObjectCount).Cells(12).Value <> "" Then
-              lngEstimateEndTime = CLng(DateAndTime.Timer) + frmSelectTablesForData.grdFoundSelected.Rows(intDBObjectCount).Cells(12).Value
+              lngEstimateEndTime = gCurrentTimerSeconds(lngStartTime) + frmSelectTablesForData.grdFoundSelected.Rows(intDBObjectCount).Cells(12).Value
             End If
           End If
         End If
@@ -290,14 +290,14 @@ Partial Public Class frmShowMatchingRecords
           If frmSelectTablesForData.grdFoundSelected.Rows(intDBObjectCount).Cells(8).Value = "1" And _
              frmSelectTablesForData.grdFoundSelected.Rows(intDBObjectCount).Cells(9).Value = "1" Then
             If frmSelectTablesForData.grdFoundSelected.Rows(intDBObjectCount).Cells(12).Value <> "" Then
-              lngEstimateEndTime = CLng(DateAndTime.Timer) + frmSelectTablesForData.grdFoundSelected.Rows(intDBObjectCount).Cells(12).Value
+              lngEstimateEndTime = gCurrentTimerSeconds(lngStartTime) + frmSelectTablesForData.grdFoundSelected.Rows(intDBObjectCount).Cells(12).Value
             End If
           End If
         Else
           If frmSelectTablesForData.grdFoundSelected.Rows(intDBObjectCount).Cells(8).Value = "1" And _
              frmSelectTablesForData.grdFoundSelected.Rows(intDBObjectCount).Cells(9).Value = "0" Then
             If frmSelectTablesForData.grdFoundSelected.Rows(intDBObjectCount).Cells(12).Value <> "" Then
-              lngEstimateEndTime = CLng(DateAndTime.Timer) + frmSelectTablesForData.grdFoundSelected.Rows(intDBObjectCount).Cells(12).Value
+              lngEstimateEndTime = gCurrentTimerSeconds(lngStartTime) + frmSelectTablesForData.grdFoundSelected.Rows(intDBObjectCount).Cells(12).Value
             End If
           End If
         End If
@@ -306,7 +306,7 @@ Partial Public Class frmShowMatchingRecords
            frmSelectTablesForData.grdFoundSelected.Rows(intDBObjectCount).Cells(7).Value = "0" And _
            frmSelectTablesForData.grdFoundSelected.Rows(intDBObjectCount).Cells(8).Value = "0" Then
           If frmSelectTablesForData.grdFoundSelected.Rows(intDBObjectCount).Cells(12).Value <> "" Then
-            lngEstimateEndTime = CLng(DateAndTime.Timer) + frmSelectTablesForData.grdFoundSelected.Rows(intDBObjectCount).Cells(12).Value
+            lngEstimateEndTime = gCurrentTimerSeconds(lngStartTime) + frmSelectTablesForData.grdFoundSelected.Rows(intDBObjectCount).Cells(12).Value
           End If
         End If
       End If

@@ -15,7 +15,7 @@ Partial Public Class frmShowMatchingRecords
             ' Timer and lngStartTime are both seconds since midnight, rounded by CLng. For
             ' example, a start at 100.4 s stored as 100 and a tick at 135.6 s rounded to 136 shows
             ' "36 seconds".
-            lblQueryTime.Text = "Timer: " & CStr(CLng(Microsoft.VisualBasic.DateAndTime.Timer) - lngStartTime) & " seconds. "
+            lblQueryTime.Text = "Timer: " & CStr(gCurrentTimerSeconds(lngStartTime) - lngStartTime) & " seconds. "
 
             If boolReadyToRunAsyncQuery0 = True Then
                 ' Maximum 10 and Value 7 give a fixed 70% bar. It signals activity, not real
@@ -99,7 +99,7 @@ Partial Public Class frmShowMatchingRecords
 
                 TimerTrackData.Enabled = False
                 ProgressBar1.Visible = False
-                lblQueryTime.Text = "Timer: " & CStr(CLng(Microsoft.VisualBasic.DateAndTime.Timer) - lngStartTime) & " seconds. "
+                lblQueryTime.Text = "Timer: " & CStr(gCurrentTimerSeconds(lngStartTime) - lngStartTime) & " seconds. "
 
                 lblStatus.Text = "Status: Done."
                 lblStatus.Visible = True
@@ -141,7 +141,7 @@ Partial Public Class frmShowMatchingRecords
         Dim intReturnVal As Integer
 
         Try
-            lblQueryTime.Text = "Timer: " & CStr(CLng(Microsoft.VisualBasic.DateAndTime.Timer) - lngStartTime) & " seconds. "
+            lblQueryTime.Text = "Timer: " & CStr(gCurrentTimerSeconds(lngStartTime) - lngStartTime) & " seconds. "
 
             If boolReadyToRunAsyncQuery0 = True Then
 

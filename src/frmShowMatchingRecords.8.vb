@@ -417,7 +417,7 @@ Partial Public Class frmShowMatchingRecords
             TimerExport.Enabled = False
         Finally
             lblStatus.Text = "Status: Done."
-            lblQueryTime.Text = "Timer: " & CStr(CInt(Microsoft.VisualBasic.Timer) - lngStartTime) & " seconds. "
+            lblQueryTime.Text = "Timer: " & CStr(gCurrentTimerSeconds(lngStartTime) - lngStartTime) & " seconds. "
             Me.Cursor = Cursors.Default
 
             ' Still 0 when the dialog was accepted but an exception came before any format
