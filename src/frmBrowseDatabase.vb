@@ -64,7 +64,7 @@ Public Class frmBrowseDatabase
             ' keeps the last normal size for restoring.
             If Me.WindowState = FormWindowState.Maximized Then
                 gboolPreviousWindowMaximized = True
-            Else
+            ElseIf Me.WindowState = FormWindowState.Normal Then
                 gboolPreviousWindowMaximized = False
                 glngPreviousWindowHeight = Me.Height
                 glngPreviousWindowWidth = Me.Width

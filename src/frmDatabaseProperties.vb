@@ -35,7 +35,7 @@ Public Class frmDatabaseProperties
             ' maximized session.
             If Me.WindowState = FormWindowState.Maximized Then
                 gboolPreviousWindowMaximized = True
-            Else
+            ElseIf Me.WindowState = FormWindowState.Normal Then
                 gboolPreviousWindowMaximized = False
                 glngPreviousWindowHeight = Me.Height
                 glngPreviousWindowWidth = Me.Width

@@ -28,7 +28,7 @@ Public Class frmSavedSearches
             ' opening.
             If Me.WindowState = FormWindowState.Maximized Then
                 gboolPreviousWindowMaximized = True
-            Else
+            ElseIf Me.WindowState = FormWindowState.Normal Then
                 gboolPreviousWindowMaximized = False
                 glngPreviousWindowHeight = Me.Height
                 glngPreviousWindowWidth = Me.Width

@@ -116,7 +116,7 @@ Public Class frmScripted
             ' non-maximized size.
             If Me.WindowState = FormWindowState.Maximized Then
                 gboolPreviousWindowMaximized = True
-            Else
+            ElseIf Me.WindowState = FormWindowState.Normal Then
                 gboolPreviousWindowMaximized = False
                 glngPreviousWindowHeight = Me.Height
                 glngPreviousWindowWidth = Me.Width

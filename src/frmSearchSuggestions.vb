@@ -676,7 +676,7 @@ Public Class frmSearchSuggestions
             'Capture maximized state
             If Me.WindowState = FormWindowState.Maximized Then
                 gboolPreviousWindowMaximized = True
-            Else
+            ElseIf Me.WindowState = FormWindowState.Normal Then
                 ' The size is stored only for a normal window, so reopening restores the
                 ' unmaximized size.
                 gboolPreviousWindowMaximized = False

@@ -167,7 +167,7 @@ Public Class frmSearchSummary
             ' globals leave the designer size.
             If Me.WindowState = FormWindowState.Maximized Then
                 gboolPreviousWindowMaximized = True
-            Else
+            ElseIf Me.WindowState = FormWindowState.Normal Then
                 gboolPreviousWindowMaximized = False
                 glngPreviousWindowHeight = Me.Height
                 glngPreviousWindowWidth = Me.Width

@@ -80,7 +80,7 @@ Public Class frmSelectDatabases
             ' When the window is maximized the stored width and height are left alone, so the last
             ' normal size is kept for the next restore.
             gboolPreviousWindowMaximized = True
-        Else
+        ElseIf Me.WindowState = FormWindowState.Normal Then
             gboolPreviousWindowMaximized = False
             glngPreviousWindowHeight = Me.Height
             glngPreviousWindowWidth = Me.Width

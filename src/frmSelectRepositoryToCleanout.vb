@@ -17,7 +17,7 @@ Public Class frmSelectRepositoryToCleanout
             ' Only the flag is saved when maximized, leaving the last normal size for the next
             ' time the form is not maximized.
             gboolPreviousWindowMaximized = True
-        Else
+        ElseIf Me.WindowState = FormWindowState.Normal Then
             gboolPreviousWindowMaximized = False
             glngPreviousWindowHeight = Me.Height
             glngPreviousWindowWidth = Me.Width

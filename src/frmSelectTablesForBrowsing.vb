@@ -72,7 +72,7 @@ Public Class frmSelectTablesForBrowsing
     Private Sub frmSelectTablesForBrowsing_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If Me.WindowState = FormWindowState.Maximized Then
             gboolPreviousWindowMaximized = True
-        Else
+        ElseIf Me.WindowState = FormWindowState.Normal Then
             gboolPreviousWindowMaximized = False
             glngPreviousWindowHeight = Me.Height
             glngPreviousWindowWidth = Me.Width

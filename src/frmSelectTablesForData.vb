@@ -197,7 +197,7 @@ Public Class frmSelectTablesForData
         ' If the form is maximized
         If Me.WindowState = FormWindowState.Maximized Then
             gboolPreviousWindowMaximized = True
-        Else
+        ElseIf Me.WindowState = FormWindowState.Normal Then
             ' Save the form's dimensions for restore when the form is reopened
             gboolPreviousWindowMaximized = False
             glngPreviousWindowHeight = Me.Height

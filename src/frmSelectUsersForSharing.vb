@@ -78,7 +78,7 @@ Public Class frmSelectUsersForSharing
         ' last normal size is kept for the next open.
         If Me.WindowState = FormWindowState.Maximized Then
             gboolPreviousWindowMaximized = True
-        Else
+        ElseIf Me.WindowState = FormWindowState.Normal Then
             gboolPreviousWindowMaximized = False
             glngPreviousWindowHeight = Me.Height
             glngPreviousWindowWidth = Me.Width
