@@ -12,7 +12,7 @@ Public Class SavedSearchesTests
     ''' <summary>
     ''' Issue 11, as new users behind the licence check, with two SQL logins and three saved searches
     ''' of the first, one run through Get Data and the three scripts: File > Open Saved Searches lists
-    ''' the three newest first and Display the most recent 2 shows two; Rename renames; Edit
+    ''' the three newest first and Display the most recent 2 shows two; Rename renames, and a cancelled Rename keeps the name; Edit
     ''' Definition opens the saved definition; Get Archived Results, after the tables' data changed,
     ''' shows the run's found and not-found lists, rows and scripts; Delete removes a search and its
     ''' stored results; Shared... with the second login lists the search for that login as shared.
@@ -49,6 +49,8 @@ Public Class SavedSearchesTests
                  CallHandler(saved, "numMaxArchivedSearches_Leave")
                  SelectSearch(saved, "Search B")
                  CallHandler(saved, "btnRename_Click")
+                 SelectSearch(saved, "Search B2")
+                 CallHandler(saved, "btnRename_Click")
                  lists.Add(Names(saved))
                  SelectSearch(saved, "Search A")
                  CallHandler(saved, "btnEditDefinition_Click")
@@ -65,7 +67,10 @@ Public Class SavedSearchesTests
              End Sub,
              Function(frm)
                  If frm.Text = "Renaming Search" Then
-                     frm.Controls.OfType(Of TextBox)().First().Text = "Search B2"
+                     ' The second rename is cancelled: the name stays.
+                     Dim box As TextBox = frm.Controls.OfType(Of TextBox)().First()
+                     If box.Text = "Search B2" Then Click(FindButton(frm, "Cancel")) : Return True
+                     box.Text = "Search B2"
                      Click(FindButton(frm, "OK"))
                      Return True
                  End If
