@@ -4,7 +4,7 @@ Imports Xunit
 Public Class BrowseDatabaseTests
 
     ''' <summary>
-    ''' Issue 12, as a new user behind the licence check: File > Browse Database on a database of three
+    ''' As a new user behind the licence check: File > Browse Database on a database of three
     ''' tables (0, 1 and 12 rows) and a view; all of them with 5 rows ordered by row count descending, a
     ''' subset of two tables, the views unticked; and Stop Query on a browse of a slow view.
     ''' </summary>

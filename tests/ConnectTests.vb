@@ -4,7 +4,7 @@ Imports Xunit
 Public Class ConnectTests
 
     ''' <summary>
-    ''' Issue 4, as a new user behind the licence check, with two databases made beforehand: File >
+    ''' As a new user behind the licence check, with two databases made beforehand: File >
     ''' Connect to SQL Server with a wrong password fails and leaves the program disconnected; with the
     ''' right one, Browse for more SQL servers lists the stand-in, Test Connection succeeds, Connect
     ''' connects and the status strip shows the server and login; View Database Access Permissions and

@@ -12,7 +12,7 @@ Public Class ExportTests
     Private boolCreateOpen As Boolean = True
 
     ''' <summary>
-    ''' Issue 10, as a new user behind the licence check, after a search for smith that found two of
+    ''' As a new user behind the licence check, after a search for smith that found two of
     ''' three tables: Save Summaries As... to Excel (sheets Found and NotFound), XML, a tab-delimited
     ''' file and a fixed-length file (an empty table's row count written as 0), and to tables of a
     ''' database made from the dialog after a refused name, which then closes at once; Save Data

@@ -5,7 +5,7 @@ Imports Xunit
 Public Class MatchingRecordsTests
 
     ''' <summary>
-    ''' Issue 8, as a new user behind the licence check, after a search for smith that found two
+    ''' As a new user behind the licence check, after a search for smith that found two
     ''' tables and counted their rows: Get Data, keep both tables, TOP 2. The table with three
     ''' matching rows shows two, the other all its two, the cells holding smith marked; Found in
     ''' Column and Found in Row show the counts; Show Column Schema shows each column's type and the

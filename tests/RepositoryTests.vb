@@ -3,7 +3,7 @@ Imports Xunit
 Public Class RepositoryTests
 
     ''' <summary>
-    ''' Issue 5, logged in as a new user behind the licence check: File > Connect to Repository
+    ''' Logged in as a new user behind the licence check: File > Connect to Repository
     ''' Database creates a new database as repository (tables, default rows, status strip, New
     ''' Search); opened again it offers that repository; a database holding user tables is confirmed
     ''' before use, and declining it, an empty one is set up instead; Unmark Repository removes the

@@ -10,12 +10,13 @@ Public Class SavedSearchesTests
     Private strPhase As String = ""
 
     ''' <summary>
-    ''' Issue 11, as new users behind the licence check, with two SQL logins and three saved searches
+    ''' As new users behind the licence check, with two SQL logins and three saved searches
     ''' of the first, one run through Get Data and the three scripts: File > Open Saved Searches lists
-    ''' the three newest first and Display the most recent 2 shows two; Rename renames, and a cancelled Rename keeps the name; Edit
-    ''' Definition opens the saved definition; Get Archived Results, after the tables' data changed,
-    ''' shows the run's found and not-found lists, rows and scripts; Delete removes a search and its
-    ''' stored results; Shared... with the second login lists the search for that login as shared.
+    ''' the three newest first and Display the most recent 2 shows two; Rename renames, and a
+    ''' cancelled Rename keeps the name; Edit Definition opens the saved definition; Get Archived
+    ''' Results, after the tables' data changed, shows the run's found and not-found lists, rows and
+    ''' scripts; Delete removes a search and its stored results; Shared... with the second login
+    ''' lists the search for that login as shared.
     ''' </summary>
     <Fact>
     Public Sub ListRenameEditArchiveDeleteAndShare()

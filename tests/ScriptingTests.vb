@@ -5,7 +5,7 @@ Imports Xunit
 Public Class ScriptingTests
 
     ''' <summary>
-    ''' Issue 9, as a new user behind the licence check, after Get Data showed rows holding smith in
+    ''' As a new user behind the licence check, after Get Data showed rows holding smith in
     ''' three tables (one keyed by a text and a date, one without a primary key): Script Search
     ''' Results gives SELECTs that return exactly those rows by key; Save Script to File writes the
     ''' text shown and Load Script from File shows it again; Replace With New Value "O'Smyth" gives

@@ -4,7 +4,7 @@ Imports Xunit
 Public Class SearchDefinitionTests
 
     ''' <summary>
-    ''' Issue 6, as a new user behind the licence check, with a repository and two databases whose
+    ''' As a new user behind the licence check, with a repository and two databases whose
     ''' tables hold text, numbers and dates: New Search; both databases, a subset of tables and views
     ''' (listed with their row counts); all these words "smith london zo" plus "ë" from Add Special
     ''' Text, case-insensitive; closed with Yes the repository holds it all and reopening shows it;

@@ -4,7 +4,7 @@ Imports Xunit
 Public Class SearchRunTests
 
     ''' <summary>
-    ''' Issue 7, as a new user behind the licence check: two databases whose tables and a view hold
+    ''' As a new user behind the licence check: two databases whose tables and a view hold
     ''' "Smith" in mixed case, numbers from 1 to 500 and dates in 2011 and 2012. A new search for the
     ''' word smith (case-insensitive) through tables and views, on one connection and then on two,
     ''' lists exactly the objects holding it as found and Get Row Counts counts their matching rows;

@@ -4,7 +4,7 @@ Imports Xunit
 Public Class SpellingTests
 
     ''' <summary>
-    ''' Issue 14, behind the licence check: "recieve happy" in a new search's text, then the Synonym,
+    ''' Behind the licence check: "recieve happy" in a new search's text, then the Synonym,
     ''' Antonym, and Spelling Suggestions button. The dialog lists receive for recieve, glad for happy
     ''' and an antonym of happy; Add on receive and glad, then Next >, appends them to the search text.
     ''' The same from Replace With New Value appends to the replace value. "the" (spelled right, no

@@ -6,7 +6,7 @@ Imports Xunit
 Public Class SuggestionsPreferencesTests
 
     ''' <summary>
-    ''' Issue 13, as a new user behind the licence check: Collect Search Suggestions from a database
+    ''' As a new user behind the licence check: Collect Search Suggestions from a database
     ''' holding "Smithfield", "London" and "Paris" shows the count and the database; typing "smi" in a
     ''' new search offers Smithfield; Remove All Suggestions empties them. In Options, 5 suggestions,
     ''' no views and one connection are saved and found again in Options, the registry and a new

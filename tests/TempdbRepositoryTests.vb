@@ -7,7 +7,7 @@ Imports Xunit
 Public Class TempdbRepositoryTests
 
     ''' <summary>
-    ''' Issue 15, as a new user behind the licence check, against a stand-in of its own so that it can
+    ''' As a new user behind the licence check, against a stand-in of its own so that it can
     ''' be restarted: tempdb chosen as repository gets the repository tables and default rows, the
     ''' start's second run of both setup steps changes nothing, a new search works; after a restart
     ''' of the stand-in (which empties tempdb) File > Connect to SQL Server makes the tables again,
