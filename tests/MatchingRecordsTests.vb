@@ -9,7 +9,8 @@ Public Class MatchingRecordsTests
     ''' tables and counted their rows: Get Data, keep both tables, TOP 2. The table with three
     ''' matching rows shows two, the other all its two, the cells holding smith marked; Found in
     ''' Column and Found in Row show the counts; Show Column Schema shows each column's type and the
-    ''' primary key; Zoom In and Zoom Out change the grids' font.
+    ''' primary key; Zoom In and Zoom Out change the grids' font. A table whose rows are gone by Get
+    ''' Data gets no grid, and the next table's label tells its own count.
     ''' </summary>
     <Fact>
     Public Sub GetDataShowsMarkedRowsCountsAndSchema()
@@ -62,6 +63,20 @@ Public Class MatchingRecordsTests
             "1 Found|1|Anna|*Smith|London",
             "1 Found|2|Bob|Jones|*Smithville"}, shown.ToArray())
         Assert.True(sizes(1) > sizes(0) AndAlso sizes(2) < sizes(1), String.Join(", ", sizes))
+
+        ' Company's rows are gone by Get Data, so Person's grid comes first; its label still weighs
+        ' Person's own count against TOP 3.
+        Dim labels As New List(Of String)
+        OnUi(Sub() SearchText("smith"),
+             Function(frm) AnswerSearch(frm, DB, Sub(summary)
+                                                     CountRows(summary)
+                                                     Sql("DELETE FROM " & DB & ".dbo.Company")
+                                                 End Sub, intTop:=3, onData:=
+                 Sub(smr)
+                     Dim ctls As List(Of Control) = smr.Panel1.Controls.Cast(Of Control).ToList()
+                     labels.AddRange(ctls.OfType(Of DataGridView)().Select(Function(g) ctls(ctls.IndexOf(g) + 1).Text))
+                 End Sub))
+        Assert.Equal(New String() {DB & ".dbo.Person  (3 rows found but only 3 are shown)"}, labels.ToArray())
     End Sub
 
 End Class
