@@ -184,7 +184,6 @@ Partial Public Class frmShowMatchingRecords
                             For intcolumnCount = intDataGridColumnsCount + 1 To intDataGridColumnsCount * 2 - 1
                                 If reader0.Item(intcolumnCount).ToString = "1" Then
                                     Dim intTruecolumnCount As Integer = intcolumnCount - intDataGridColumnsCount
-                                    intRowPosition = DataGridView(intDataGridViewsHighestIndex).Rows.Count - 1
                                     ' For an Integer, Nothing is 0, so both branches add one hit
                                     ' to column k.
                                     If intRowHits(intTruecolumnCount) = Nothing Then
@@ -390,7 +389,6 @@ Partial Public Class frmShowMatchingRecords
                             For intcolumnCount = intDataGridColumnsCount + 1 To intDataGridColumnsCount * 2 - 1
                                 If reader1.Item(intcolumnCount).ToString = "1" Then
                                     Dim intTruecolumnCount As Integer = intcolumnCount - intDataGridColumnsCount
-                                    intRowPosition = DataGridView(intDataGridViewsHighestIndex).Rows.Count - 1
                                     If intRowHits(intTruecolumnCount) = Nothing Then
                                         intRowHits(intTruecolumnCount) = 1
                                     Else
