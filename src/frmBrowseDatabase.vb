@@ -477,10 +477,10 @@ Public Class frmBrowseDatabase
 
                                     ' True only for the first row added after the header row, so
                                     ' the row-count label is written once per object. Counts of 1
-                                    ' and 0 get their own wording and -1 means unknown. For
-                                    ' example, "12" gives "(Table has 12 rows)".
+                                    ' and 0 get their own wording and -1 means unknown; a blanked
+                                    ' count gets no label. For example, "12" gives "(Table has 12 rows)".
                                     If grdBrowse.Rows.Count - 1 = intCurrentRowIndex + 1 Then
-                                        If CDbl(strTotalRowCounts) > 1 Then
+                                        If Val(strTotalRowCounts) > 1 Then
                                             grdBrowse.Rows(intCurrentRowIndex + 1).HeaderCell.Value = "(" & strObjectType & " has " & strTotalRowCounts & " rows)"
                                         ElseIf strTotalRowCounts = "0" Then
                                             grdBrowse.Rows(intCurrentRowIndex + 1).HeaderCell.Value = "(" & strObjectType & " has no rows)"
